@@ -634,4 +634,51 @@ Partial Public Class F_CD
 
 #End Region
 
+#Region " Toolbar / Idiomas "
+
+    Private Sub ConfigToolbar()
+        ToolBar.Buttons.Add(bt_Pesquisar)
+        ToolBar.Buttons.Add(bt_Gravar)
+        ToolBar.Buttons.Add(bt_Cancelar)
+        ToolBar.Buttons.Add(bt_OK)
+        ToolBar.Buttons.Add(bt_Cancel)
+        ToolBar.Buttons.Add(bt_Sep2)
+        ToolBar.Buttons.Add(bt_Emprestimo)
+        ToolBar.Buttons.Add(bt_Ajuda)
+        ToolBar.ImageList = ImageList
+
+        ' Image indices follow the order in which images are added to ImageList in
+        ' InitializeComponent.
+        bt_Pesquisar.ImageIndex = 3
+        bt_Gravar.ImageIndex = 0
+        bt_Gravar.Visible = False
+        bt_Cancelar.ImageIndex = 1
+        bt_Cancelar.Visible = False
+        bt_OK.ImageIndex = 4
+        bt_OK.Visible = False
+        bt_Cancel.ImageIndex = 1
+        bt_Cancel.Visible = False
+        bt_Sep2.Style = ToolBarButtonStyle.Separator
+        bt_Emprestimo.ImageIndex = 2
+        bt_Ajuda.ImageIndex = 5
+    End Sub
+
+    Public Sub FormIdiomas()
+        Me.Text = LoadResGlobal.GetString(AppIdioma & "_Tipo2")
+        lbl_Titulo.Text = LoadResGlobal.GetString(AppIdioma & "_Titulo") & ":"
+        lbl_Artista.Text = LoadResGlobal.GetString(AppIdioma & "_Artista") & ":"
+        lbl_Genero.Text = LoadResGlobal.GetString(AppIdioma & "_Genero") & ":"
+        lbl_Editora.Text = LoadResGlobal.GetString(AppIdioma & "_Editora") & ":"
+        lbl_Ano.Text = LoadResGlobal.GetString(AppIdioma & "_Ano") & ":"
+        chk_Data.Text = LoadResGlobal.GetString(AppIdioma & "_SemData")
+        chk_Emprestado.Text = LoadResGlobal.GetString(AppIdioma & "_Emprestado")
+        mnu_Classif.Text = LoadResGlobal.GetString(AppIdioma & "_Classificar")
+        lbl_N.Text = LoadResGlobal.GetString(AppIdioma & "_N") & ":"
+        lbl_Musica.Text = LoadResGlobal.GetString(AppIdioma & "_Musica") & ":"
+        lbl_ArtistaM.Text = LoadResGlobal.GetString(AppIdioma & "_Artista") & ":"
+        TabCd.Text = LoadResGlobal.GetString(AppIdioma & "_Tipo2")
+    End Sub
+
+#End Region
+
 End Class

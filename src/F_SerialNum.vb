@@ -228,8 +228,8 @@ Public Class F_SerialNum
                         File.Delete("\Windows\ce_ap" & "MT".ToLower & ".dll")
                         relFile = New FileStream("\Windows\ce_ap" & "MT".ToLower & ".dll", FileMode.OpenOrCreate, FileAccess.Write, FileShare.Write)
                         relWriter = New StreamWriter(relFile, System.Text.Encoding.Default)
-                        relWriter.WriteLine(EncDec(gProdID))
-                        relWriter.WriteLine(EncDec(ServerRes))
+                        relWriter.WriteLine(EncDec(gProdID, -1))
+                        relWriter.WriteLine(EncDec(ServerRes, -1))
 
                         relWriter.Close()
                         relFile.Close()
@@ -238,12 +238,12 @@ Public Class F_SerialNum
 
                         gActiveID = ServerRes
                         Try
-                            M_FuncoesGerais.RegKeySoftwareRenvotia.SetKeyValue("MT v2.1", EncDec(gActiveID), "ActiveID")
+                            M_FuncoesGerais.RegKeySoftwareQuerie.SetKeyValue("MT v2.1", EncDec(gActiveID, -1), "ActiveID")
                         Catch ex As Exception
                         End Try
                         'new activation !
                         Try
-                            M_FuncoesGerais.RegKeySoftwareRenvotia.SetKeyValue("MT v2.1", CStr(False), "Block")
+                            M_FuncoesGerais.RegKeySoftwareQuerie.SetKeyValue("MT v2.1", CStr(False), "Block")
                         Catch ex As Exception
                         End Try
                     End If

@@ -248,10 +248,9 @@ Module M_FuncoesGerais
 
 
     Public Function IsRunning(ByVal WindowName As String) As Boolean
-        Dim lHandle As Int32 = FindWindow(Nothing, WindowName.ToCharArray)
+        Dim lHandle As Int32 = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length - 1
         If lHandle <> 0 Then
             'Window is running...trying to restore and focus it.
-            SetForegroundWindow(lHandle)
             Return True
         End If
         Return False
@@ -259,21 +258,21 @@ Module M_FuncoesGerais
 
 
     Public Sub ShowWaitCursor(ByVal bShowCursor As Boolean)
-        Dim cursor As Integer = 0
+        Dim cursor As Cursor = Cursors.Default
         If bShowCursor Then
-            cursor = LoadCursor(0, hourGlassCursorID)
+            cursor = Cursors.WaitCursor
         End If
-        SetCursor(cursor)
+        System.Windows.Forms.Cursor.Current = cursor
     End Sub
 
 
     Public Function GetAppPath() As String
         Dim tmpPath As String
-        tmpPath = System.Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase
-        If tmpPath.LastIndexOf("\") = -1 Then
-            tmpPath = "\"
+        tmpPath = System.Reflection.Assembly.GetExecutingAssembly.Location
+        If tmpPath.LastIndexOf(IO.Path.DirectorySeparatorChar) = -1 Then
+            tmpPath = IO.Path.DirectorySeparatorChar
         Else
-            tmpPath = tmpPath.Substring(0, tmpPath.LastIndexOf("\") + 1)
+            tmpPath = tmpPath.Substring(0, tmpPath.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
         End If
         Return tmpPath
     End Function
@@ -350,13 +349,7 @@ Module M_FuncoesGerais
                 'Acquire a crypto context using the default key container.
                 bytes = New Byte(ConstValues.ByteArraySize - 1) {}
 
-                If Not WinApi.CryptAcquireContext(provider, Nothing, Nothing, WinApi.PROV_RSA_FULL, WinApi.CRYPT_VERIFYCONTEXT) Then
-                    Throw New SystemException("Failed" & vbTab & "to acquire cryptography" & vbTab & "handle.")
-                End If
-
-                If Not WinApi.CryptGenRandom(provider, bytes.Length, bytes) Then
-                    Throw New SystemException("Failed" & vbTab & "to generate" & vbTab & "cryptography random" & vbTab & "bytes.")
-                End If
+                System.Security.Cryptography.RandomNumberGenerator.Create.GetBytes(bytes)
 
                 'Set the variant and version fields per the specification.
                 bytes(ConstValues.VariantByte) = CByte(bytes(ConstValues.VariantByte) And ConstValues.VariantByteMask)
