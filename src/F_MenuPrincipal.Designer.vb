@@ -195,7 +195,7 @@ Partial Public Class F_MenuPrincipal
         '
         'F_MenuPrincipal
         '
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedToolWindow
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.ClientSize = CType(resources.GetObject("$this.ClientSize"), System.Drawing.Size)
         Me.Controls.Add(Me.pic_Fundo)
         Me.Enabled = CType(resources.GetObject("$this.Enabled"), Boolean)
