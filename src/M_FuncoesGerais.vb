@@ -265,6 +265,16 @@ Module M_FuncoesGerais
         System.Windows.Forms.Cursor.Current = cursor
     End Sub
 
+    'Windows CE shows a form's ToolBar in the menu bar at its foot. Here it is docked there, below
+    'the form's designed area, and the empty MainMenu is dropped: Mono leaves a tool window that
+    'has one without a working close box.
+    Public Sub BarraCE(ByVal f As Form, Optional ByVal tb As ToolBar = Nothing)
+        f.Menu = Nothing
+        If tb Is Nothing Then Exit Sub
+        tb.Dock = DockStyle.Bottom
+        f.Height += tb.Height
+    End Sub
+
 
     Public Function GetAppPath() As String
         Dim tmpPath As String
