@@ -513,6 +513,7 @@ Public Class F_Sincronizacao
       ToolBar.Buttons.Add(bt_Sep)
       ToolBar.Buttons.Add(bt_Ajuda)
       ToolBar.ImageList = ImageList1
+      BarraCE(Me, ToolBar)
       bt_Config.ImageIndex = 0
       bt_Sep.Style = ToolBarButtonStyle.Separator
       bt_Ajuda.ImageIndex = 1

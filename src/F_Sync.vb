@@ -476,7 +476,7 @@ Public Class F_Sync
                                     If DrLerPPC(n).ToString.Trim = "" Then
                                         SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                     Else
-                                        SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), "' + char(13) + '")
+                                        SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
                                     End If
                                 ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                     SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -639,7 +639,7 @@ Public Class F_Sync
                                         If DrLerPPC(n).ToString.Trim = "" Then
                                             SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                         Else
-                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), "' + char(13) + '")
+                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
                                         End If
                                     ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                         SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -724,7 +724,7 @@ Public Class F_Sync
                                         If DrLerPPC(n).ToString.Trim = "" Then
                                             SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                         Else
-                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), "' + char(13) + '")
+                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
                                         End If
                                     ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                         SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -1040,7 +1040,7 @@ Public Class F_Sync
                                 If DrLerPPC(n).ToString.Trim = "" Then
                                     SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                 Else
-                                    SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), "' + char(13) + '")
+                                    SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
                                 End If
                             ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                 SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))

@@ -174,7 +174,7 @@ Namespace Global.System.Data.SqlServerCe
     End Class
 
     Public Class SqlCeDataReader
-        Private Dados As SqliteBase.Resultado
+        Friend Dados As SqliteBase.Resultado
         Private Linha As Integer = -1
 
         Friend Sub New(ByVal Dados As SqliteBase.Resultado)

@@ -11,6 +11,9 @@ Namespace Global.SqliteStandIn
 
         Private Registado As Boolean
 
+        'Folder of the office server's databases (SqlClient.vb), as the program's .config names it
+        Public PastaServidor As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Configuration.ConfigurationManager.AppSettings("PastaServidorSQL") & "")
+
         'Reads one key ("data source", "initial catalog"...) of a connection string; "" if absent
         Public Function Chave(ByVal ConnectionString As String, ByVal Nome As String) As String
             For Each Parte As String In ConnectionString.Split(";"c)

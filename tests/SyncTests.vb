@@ -1,0 +1,167 @@
+Imports System.Linq
+Imports System.Reflection
+Imports Mono.Data.Sqlite
+Imports SqliteStandIn
+
+' Synchronisation with the office database: each job of F_Sincronizacao run through F_Sync as
+' the user starts it, against an office database made from stubs/BDEscritorio.sql in a temporary
+' folder; then the conflict rule of Sincronizar and the connection errors.
+Public Class SyncTests
+
+    Private Shared Escritorio As String
+
+    'A fresh handheld holding a DVD, a CD with a track, a book, a loan and a shopping entry, as
+    'the forms leave them (ins=1), and a new empty office database
+    Private Shared Sub Preparar()
+        BaseDadosNova()
+        QuerieDB = Nothing
+        SqliteBase.PastaServidor = IO.Path.Combine(IO.Path.GetTempPath, "MobileTecaSync" & Process.GetCurrentProcess.Id)
+        IO.Directory.CreateDirectory(SqliteBase.PastaServidor)
+        Escritorio = IO.Path.Combine(SqliteBase.PastaServidor, "Q_MOBILETECA_BDSQL.mdf")
+        IO.File.Delete(Escritorio)
+        PC(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/BDEscritorio.sql")))
+        For Each Sql As String In New String() {
+            "INSERT INTO DVDS (dvd_Cod, dvd_Titulo, dvd_Sumario, dvd_Foto, dvd_Data, ins) VALUES ('22222222-0000-0000-0000-000000000001', 'Aniki-Bóbó', 'Porto,' || char(13, 10) || '1942', X'FFD8', '06-01-2008', 1)",
+            "INSERT INTO CDS (cd_Cod, cd_Titulo, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Fado', 1)",
+            "INSERT INTO Musicas (mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Barco Negro', 'Amália', 1)",
+            "INSERT INTO Livros (liv_Titulo, ins) VALUES ('Os Maias', 1)",
+            "INSERT INTO Emprestimos (emp_Titulo, emp_Nome, emp_Data, emp_Tipo, emp_CodDVD, ins) VALUES ('Aniki-Bóbó', 'Rui', '06-01-2008', 1, '22222222-0000-0000-0000-000000000001', 1)",
+            "INSERT INTO ListaCompras (lst_Tipo, lst_Titulo, ins) VALUES (3, 'Memorial do Convento', 1)"}
+            Valor(Sql)
+        Next
+    End Sub
+
+    'One value read (or a statement run) on the office database
+    Private Shared Function PC(ByVal Sql As String) As Object
+        Using Ligacao As New SqliteConnection("Data Source=" & Escritorio)
+            Ligacao.Open()
+            Return New SqliteCommand(Sql, Ligacao).ExecuteScalar
+        End Using
+    End Function
+
+    'The settings form with the office server as Testar saved it
+    Private Shared Function Abrir() As F_Sincronizacao
+        Abrir = New F_Sincronizacao
+        Abrir.Show()
+        Abrir.txb_Servidor.Text = "localhost"
+        Abrir.txb_BaseDados.Text = "Q_MOBILETECA_BDSQL"
+    End Function
+
+    'A click on one of the form's action pictures or labels, with its confirmations answered Yes
+    Private Shared Sub Correr(ByVal Accao As Control)
+        Responder(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Accao, New Object() {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub EnviarPoeNoPCOsRegistosDoPocket()
+        NaUI(Sub()
+                 Preparar()
+                 Correr(Abrir().pic_Enviar)
+                 Assert.Equal("Aniki-Bóbó", PC("SELECT dvd_Titulo FROM DVDS WHERE dvd_Data = '2008-06-01 00:00:00' AND hex(dvd_Foto) = 'FFD8'"))
+                 Assert.Equal(6L, PC("SELECT (SELECT COUNT(1) FROM CDS) + (SELECT COUNT(1) FROM Musicas) + (SELECT COUNT(1) FROM Livros) + (SELECT COUNT(1) FROM Emprestimos) + (SELECT COUNT(1) FROM ListaCompras) + (SELECT COUNT(1) FROM Actualizacoes)"))
+                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS WHERE ins + upd + del > 0"))
+                 Assert.Equal("Porto," & vbCr & "1942", PC("SELECT dvd_Sumario FROM DVDS"))
+                 Assert.Equal(CalcularID, PC("SELECT PPC_ID FROM LastSync"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LimparPocketEReceberTrazemDeVoltaOsRegistos()
+        NaUI(Sub()
+                 Preparar()
+                 Correr(Abrir().pic_Enviar)
+                 Correr(Abrir().pic_ApagarPPC)
+                 Assert.Equal(0L, Valor("SELECT COUNT(1) FROM DVDS"))
+                 Correr(Abrir().pic_Receber)
+                 Assert.Equal("Barco Negro", Valor("SELECT mus_Nome FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod"))
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Emprestimos INNER JOIN DVDS ON emp_CodDVD = dvd_Cod WHERE dvd_Foto IS NOT NULL"))
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Actualizacoes"))
+                 Assert.Equal(7L, Valor("SELECT COUNT(1) FROM Aux_Regioes"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LimparPCDeixaSoOsRegistosDeOrigem()
+        NaUI(Sub()
+                 Preparar()
+                 Correr(Abrir().pic_Enviar)
+                 Correr(Abrir().pic_ApagarPC)
+                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
+                 Assert.Equal(1L, PC("SELECT COUNT(1) FROM Actualizacoes"))
+                 Assert.Equal(7L, PC("SELECT COUNT(1) FROM Aux_Regioes"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SincronizarJuntaOsDoisLadosEOEscolhidoGanhaOConflito()
+        NaUI(Sub()
+                 Preparar()
+                 Correr(Abrir().pic_Enviar)
+                 For Sentido As Integer = 0 To 1
+                     'the DVD changed on both sides; a new CD track on the handheld; the book deleted on the office
+                     Valor("UPDATE DVDS SET dvd_Titulo = 'Pocket', upd = 1")
+                     Valor("INSERT INTO Musicas (mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Faixa " & Sentido & "', 'Amália', 1)")
+                     PC("UPDATE DVDS SET dvd_Titulo = 'PC', upd = 1")
+                     PC("UPDATE Livros SET del = 1")
+                     Dim f As F_Sincronizacao = Abrir()
+                     f.cmb_Sentido.SelectedIndex = Sentido
+                     Correr(f.pic_Sync)
+                     Assert.Equal(If(Sentido = 0, "PC", "Pocket"), Valor("SELECT dvd_Titulo FROM DVDS"))
+                     Assert.Equal(Valor("SELECT dvd_Titulo FROM DVDS"), PC("SELECT dvd_Titulo FROM DVDS"))
+                     Assert.Equal(2L + Sentido, PC("SELECT COUNT(1) FROM Musicas"))
+                     Assert.Equal(0L, Valor("SELECT COUNT(1) FROM Livros"))
+                     Assert.Equal(0L, PC("SELECT COUNT(1) FROM Livros"))
+                 Next
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CancelarDuranteOEnvioNaoMudaNada()
+        NaUI(Sub()
+                 Preparar()
+                 Dim Relogio As New Windows.Forms.Timer With {.Interval = 1}
+                 AddHandler Relogio.Tick, Sub()
+                                              Dim s As F_Sync = Application.OpenForms.OfType(Of F_Sync).FirstOrDefault
+                                              If s IsNot Nothing Then
+                                                  Relogio.Stop()
+                                                  s.bt_Cancelar.PerformClick()
+                                              End If
+                                          End Sub
+                 Relogio.Start()
+                 Dim f As F_Sincronizacao = Abrir()
+                 Correr(f.pic_Enviar)
+                 Relogio.Dispose()
+                 Assert.False(f.IsDisposed)
+                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
+                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM LastSync"))
+                 Assert.Equal(True, Valor("SELECT ins FROM DVDS"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TestarRecusaOutroServidorEBaseQueNaoExisteEGuardaABoa()
+        NaUI(Sub()
+                 Preparar()
+                 Dim f As F_Sincronizacao = Abrir()
+                 f.txb_Servidor.Text = "outro-servidor"
+                 Responder()
+                 f.bt_Connect.PerformClick()
+                 Assert.Contains(vbNewLine & "17 - ", Mensagens(0))
+                 f.txb_Servidor.Text = Environment.MachineName
+                 f.txb_BaseDados.Text = "Nao_Existe"
+                 f.bt_Connect.PerformClick()
+                 Assert.Contains(vbNewLine & "4060 - ", Mensagens(1))
+                 Assert.Null(QuerieDB)
+                 f.txb_BaseDados.Text = "Q_MOBILETECA_BDSQL"
+                 f.bt_Connect.PerformClick()
+                 Assert.Equal(3, Mensagens.Count)
+                 Assert.Equal(Environment.MachineName, Valor("SELECT AppCon_ServidorPC FROM App_Config"))
+                 f.Dispose()
+                 f = New F_Sincronizacao
+                 f.Show()
+                 Assert.Equal(Environment.MachineName, f.txb_Servidor.Text)
+             End Sub)
+    End Sub
+
+End Class
