@@ -202,6 +202,7 @@ Partial Public Class F_CD
         txb_Titulo.Text = ""
         txb_Artista.Text = ""
         txb_Genero.Text = ""
+        GenAlt = False
         txb_Custo.Text = ""
         txb_Ano.Text = ""
         cmb_Editora.SelectedIndex = -1

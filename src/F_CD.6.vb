@@ -616,7 +616,7 @@ Partial Public Class F_CD
     ''' Only digits (codes 48 to 57) and Backspace (8) are accepted. Other keys beep, are
     ''' discarded and do not mark the record as changed.
     ''' </summary>
-    Private Sub txb_NotDec_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txb_NumeroM.KeyPress, txb_NMusicas.KeyPress
+    Private Sub txb_NotDec_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txb_NumeroM.KeyPress, txb_NMusicas.KeyPress, txb_Ano.KeyPress
         If (Asc(e.KeyChar) < 48 Or Asc(e.KeyChar) > 57) And Asc(e.KeyChar) <> 8 Then
             Beep()
             e.Handled = True
@@ -632,9 +632,83 @@ Partial Public Class F_CD
         End If
     End Sub
 
+    ''' <summary>
+    ''' The price and the track time take digits, Backspace and one separator: DecSep in the
+    ''' price (SavInfo stores it as "."), ":" in the time (m:ss).
+    ''' </summary>
+    Private Sub txb_Sep_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txb_Custo.KeyPress, txb_Tempo.KeyPress
+        Dim Sep As String = IIf(sender Is txb_Tempo, ":", DecSep)
+        If e.KeyChar = Sep AndAlso InStr(CType(sender, TextBox).Text, Sep) = 0 Then
+            txb_KeyPress(sender, e)
+        Else
+            txb_NotDec_KeyPress(sender, e)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' CheckedChanged, not CheckStateChanged: Mono raises CheckStateChanged on a click but not when
+    ''' MostraRegistos or LimpaForm set Checked, and the picker must follow both.
+    ''' </summary>
+    Private Sub chk_Data_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Data.CheckedChanged
+        dtp_Data.Enabled = Not chk_Data.Checked
+        dtp_ValueChanged(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' Values set while a record is shown (MostraReg) or search criteria are entered do not mark
+    ''' the record as changed.
+    ''' </summary>
+    Private Sub dtp_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dtp_Data.ValueChanged, chk_Varios.CheckStateChanged
+        If Me.EmPesq Or MostraReg Then Exit Sub
+        If Me.InfoAlt = False Then
+            Me.InfoAlt = True
+            BotoesVisible(False)
+        End If
+    End Sub
+
+    Private Sub txb_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txb_Titulo.GotFocus, txb_Artista.GotFocus, txb_Custo.GotFocus, txb_Ano.GotFocus, txb_NMusicas.GotFocus, txb_Inserir.GotFocus, txb_Musica.GotFocus, txb_ArtistaM.GotFocus, txb_NumeroM.GotFocus, txb_Tempo.GotFocus
+        Try
+            InPanel.Enabled = True
+        Catch
+        End Try
+    End Sub
+
+    Private Sub txb_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txb_Titulo.LostFocus, txb_Artista.LostFocus, txb_Custo.LostFocus, txb_Ano.LostFocus, txb_NMusicas.LostFocus, txb_Inserir.LostFocus, txb_Musica.LostFocus, txb_ArtistaM.LostFocus, txb_NumeroM.LostFocus, txb_Tempo.LostFocus
+        Try
+            InPanel.Enabled = False
+        Catch
+        End Try
+    End Sub
+
 #End Region
 
 #Region " Toolbar / Idiomas "
+
+    Private Sub ToolBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar.ButtonClick
+        ' The index is the order in which ConfigToolbar adds the buttons.
+        Select Case Me.ToolBar.Buttons.IndexOf(e.Button)
+            Case 0
+                bt_Pesquisar_Click(Nothing, Nothing)
+            Case 1
+                bt_Gravar_Click(Nothing, Nothing)
+            Case 2
+                bt_Cancelar_Click(Nothing, Nothing)
+            Case 3
+                bt_Ok_Click(Nothing, Nothing)
+            Case 4
+                bt_Cancel_Click(Nothing, Nothing)
+            Case 5
+                '   Sep
+            Case 6
+                bt_Emprestimo_Click(Nothing, Nothing)
+            Case 7
+                Try
+                    OpenNETCF.WinAPI.Core.ShellExecute(GetAppPath() & "Help_" & AppIdioma & ".htm", "")
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                End Try
+        End Select
+    End Sub
 
     Private Sub ConfigToolbar()
         ToolBar.Buttons.Add(bt_Pesquisar)
@@ -677,6 +751,17 @@ Partial Public Class F_CD
         lbl_Musica.Text = LoadResGlobal.GetString(AppIdioma & "_Musica") & ":"
         lbl_ArtistaM.Text = LoadResGlobal.GetString(AppIdioma & "_Artista") & ":"
         TabCd.Text = LoadResGlobal.GetString(AppIdioma & "_Tipo2")
+        TabMusicas.Text = LoadResGlobal.GetString(AppIdioma & "_Musicas")
+        tab_Foto.Text = LoadResGlobal.GetString(AppIdioma & "_Imagem")
+        lbl_Custo.Text = LoadResGlobal.GetString(AppIdioma & "_Preco") & " (" & SymbMoeda & "):"
+        lbl_NMusicas.Text = LoadResGlobal.GetString(AppIdioma & "_N") & " " & TabMusicas.Text & ":"
+        chk_Varios.Text = LoadResGlobal.GetString(AppIdioma & "_Varios")
+        label1.Text = LoadResGlobal.GetString(AppIdioma & "_Aquisicao") & ":"
+        lbl_Tempo.Text = LoadResGlobal.GetString(AppIdioma & "_Tempo") & ":"
+        col_N.Text = LoadResGlobal.GetString(AppIdioma & "_N")
+        col_Musica.Text = LoadResGlobal.GetString(AppIdioma & "_Musica")
+        col_ArtistaM.Text = LoadResGlobal.GetString(AppIdioma & "_Artista")
+        col_Tempo.Text = LoadResGlobal.GetString(AppIdioma & "_Tempo")
     End Sub
 
 #End Region

@@ -30,6 +30,7 @@ Namespace Global.QuerieCF_Objs
                     Return MyBase.Format
                 End Get
                 Set(ByVal value As DateTimePickerFormat)
+                    If CustomFormat Is Nothing Then CustomFormat = Globalization.DateTimeFormatInfo.CurrentInfo.ShortDatePattern
                     MyBase.Format = value
                 End Set
             End Property

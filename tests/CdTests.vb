@@ -1,0 +1,198 @@
+Imports System.Reflection
+
+' The CD form (F_CD) as the CD list opens it: a new CD with publisher, genre and tracks, its detail,
+' then required fields, the search, the track list and the keys the number fields take.
+Public Class CdTests
+
+    Private Const Oculto As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    'A toolbar button pressed, as the form's ToolBar_ButtonClick receives it
+    Private Shared Sub Botao(ByVal tb As ToolBar, ByVal i As Integer)
+        GetType(ToolBar).GetMethod("OnButtonClick", Oculto).Invoke(tb, New Object() {New ToolBarButtonClickEventArgs(tb.Buttons(i))})
+    End Sub
+
+    'A tap on a picture button
+    Private Shared Sub Tocar(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Oculto).Invoke(c, New Object() {EventArgs.Empty})
+    End Sub
+
+    'Keys typed: those the form's KeyPress lets through reach the text box
+    Private Shared Sub Teclar(ByVal t As TextBox, ByVal Teclas As String)
+        For Each c As Char In Teclas
+            Dim e As New KeyPressEventArgs(c)
+            GetType(Control).GetMethod("OnKeyPress", Oculto).Invoke(t, New Object() {e})
+            If Not e.Handled Then t.Text &= c
+        Next
+    End Sub
+
+    'The list as the menu CDs opens it, on a fresh database with the CD genres Jazz and Modal
+    Private Shared Sub Lista()
+        BaseDadosNova()
+        Valor("INSERT INTO Aux_Generos (gen_Cod, gen_Desc, gen_Tipo) VALUES ('" & Jazz & "', 'Jazz', 2)")
+        Valor("INSERT INTO Aux_Generos (gen_Cod, gen_Desc, gen_Tipo) VALUES ('" & Modal & "', 'Modal', 2)")
+        fListar = New F_Listar
+        fListar.TipoInfo = "C"
+        fListar.CarregarInfo(0, "SELECT cd_Cod, cd_Titulo, cd_Ano FROM CDS WHERE del=0 ORDER BY cd_Titulo", "cd_Cod", "cd_Titulo", "cd_Ano", "CDs")
+        fListar.Show()
+    End Sub
+    Private Shared ReadOnly Jazz As String = Guid.NewGuid.ToString, Modal As String = Guid.NewGuid.ToString
+
+    'Genres as the picker (F_Auxiliar "G") leaves them in the form
+    Private Shared Sub Generos(ByVal f As F_CD, ByVal ParamArray Cods() As String)
+        GetType(F_CD).GetField("aGenero", Oculto).SetValue(f, Cods)
+        GetType(F_CD).GetField("GenAlt", Oculto).SetValue(f, True)
+    End Sub
+
+    'Novo in the list, title, artist, year and price, Gravar
+    Private Shared Function NovoCd(ByVal Titulo As String, ByVal Ano As String, ByVal ParamArray Gen() As String) As F_CD
+        Botao(fListar.ToolBar, 3)
+        NovoCd = fCDs
+        NovoCd.txb_Titulo.Text = Titulo : NovoCd.txb_Artista.Text = "Miles Davis" : NovoCd.txb_Ano.Text = Ano : NovoCd.txb_Custo.Text = "12.5"
+        If Gen.Length > 0 Then Generos(NovoCd, Gen)
+        Botao(NovoCd.ToolBar, 1)
+    End Function
+
+    Private Shared Function Itens() As String
+        Itens = ""
+        For Each i As Object In fListar.lst_Main.Items
+            Itens &= i.ToString & ";"
+        Next
+    End Function
+
+    <Fact>
+    Public Sub NovoCdComEditoraGeneroEMusicaFicaNaListaEEmDetalhe()
+        NaUI(Sub()
+                 Lista()
+                 Botao(fListar.ToolBar, 3)
+                 Dim f As F_CD = fCDs
+                 f.txb_Titulo.Text = "Kind of Blue" : f.txb_Artista.Text = "Miles Davis" : f.txb_Ano.Text = "1959" : f.txb_Custo.Text = "12.5"
+                 Tocar(f.bt_Inserir) : f.txb_Inserir.Text = "Columbia" : Tocar(f.pic_Gravar)
+                 Generos(f, Jazz)
+                 Botao(f.ToolBar, 1)
+                 f.Tabs.SelectedIndex = 1
+                 Tocar(f.bt_NovoM) : f.txb_Musica.Text = "So What" : f.txb_Tempo.Text = "9:22" : Tocar(f.pic_GravarM)
+                 f.Close()
+                 Assert.Equal("Kind of Blue (1959);", Itens)
+                 Botao(fListar.ToolBar, 6)
+                 Assert.Equal("Columbia", f.cmb_Editora.Text)
+                 Assert.Equal("Jazz", f.txb_Genero.Text)
+                 Assert.Equal(1, f.lsv_Musicas.Items.Count)
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM CDS INNER JOIN Aux_EditCD ON cd_Editora = AuxEdCD_Cod WHERE cd_Titulo = 'Kind of Blue' AND cd_Artista = 'Miles Davis' AND cd_Ano = 1959 AND cd_Preco = 12.5 AND cd_NMusicas = 1 AND AuxEdCD_Desc = 'Columbia' AND CDS.ins = 1"))
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM GeneroCD WHERE del = 0 AND gCd_Genero = '" & Jazz & "'"))
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod WHERE mus_Nome = 'So What' AND mus_Numero = 1 AND mus_Tempo = '9:22'"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SemTituloEArtistaOuSemNumeroNadaSeGrava()
+        NaUI(Sub()
+                 Lista()
+                 Dim Obrig As String = LoadResGlobal.GetString("pt_Obrig") & " "
+                 Botao(fListar.ToolBar, 3)
+                 Dim f As F_CD = fCDs
+                 Responder()
+                 Botao(f.ToolBar, 1)
+                 Assert.Equal(New String() {Obrig & "Título, Artista"}, Mensagens.ToArray)
+                 Assert.Equal(0L, Valor("SELECT COUNT(1) FROM CDS"))
+                 f.txb_Titulo.Text = "Kind of Blue" : f.txb_Artista.Text = "Miles Davis"
+                 Botao(f.ToolBar, 1)
+                 f.Tabs.SelectedIndex = 1
+                 Tocar(f.bt_NovoM) : f.txb_Musica.Text = "So What" : f.txb_NumeroM.Text = ""
+                 Responder()
+                 Tocar(f.pic_GravarM)
+                 Assert.Equal(New String() {Obrig & "Nº"}, Mensagens.ToArray)
+                 Assert.Equal(0L, Valor("SELECT COUNT(1) FROM Musicas"))
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PesquisaPorTituloAnoEGeneroEAvisaQuandoNadaEncontra()
+        NaUI(Sub()
+                 Lista()
+                 NovoCd("Kind of Blue", "1959", Modal).Close()
+                 NovoCd("Jazz at Massey Hall", "1953", Jazz).Close()
+                 Dim Procurar = Function(Criterios As Action(Of F_CD)) As String
+                                    Botao(fListar.ToolBar, 0)
+                                    Criterios(fCDs)
+                                    Botao(fCDs.ToolBar, 3)
+                                    Return Itens()
+                                End Function
+                 Assert.Equal("Kind of Blue (1959);", Procurar(Sub(f) f.txb_Titulo.Text = "blue"))
+                 Assert.Equal("Jazz at Massey Hall (1953);", Procurar(Sub(f) f.txb_Ano.Text = "1953"))
+                 Assert.Equal("Kind of Blue (1959);", Procurar(Sub(f) Generos(f, Modal)))
+                 'the genre of the last search is not kept as a hidden criterion
+                 Assert.Equal("Jazz at Massey Hall (1953);", Procurar(Sub(f) f.txb_Titulo.Text = "massey"))
+                 Responder(MsgBoxResult.Yes)
+                 Procurar(Sub(f) f.txb_Titulo.Text = "zzz")
+                 Assert.Equal(New String() {LoadResGlobal.GetString("pt_ResultPesq")}, Mensagens.ToArray)
+                 Assert.True(fCDs.Visible)
+                 Responder(MsgBoxResult.No)
+                 fCDs.txb_Titulo.Text = "zzz"
+                 Botao(fCDs.ToolBar, 3)
+                 Assert.False(fCDs.Visible)
+                 Assert.Equal("Jazz at Massey Hall (1953);", Itens)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MusicasNumeramSeEditamSeEApagamSe()
+        NaUI(Sub()
+                 Lista()
+                 Dim f As F_CD = NovoCd("Kind of Blue", "1959")
+                 f.Tabs.SelectedIndex = 1
+                 For Each Nome As String In New String() {"So What", "Freddie Freeloader", "Blue in Green"}
+                     Tocar(f.bt_NovoM)
+                     Assert.Equal("Miles Davis", f.txb_ArtistaM.Text)
+                     f.txb_Musica.Text = Nome
+                     Tocar(f.pic_GravarM)
+                 Next
+                 Assert.Equal(3L, Valor("SELECT MAX(mus_Numero) FROM Musicas"))
+                 Assert.Equal(3L, Valor("SELECT cd_NMusicas FROM CDS"))
+                 f.lsv_Musicas.Items(1).Selected = True
+                 Tocar(f.bt_DetalheM)
+                 Assert.Equal("Freddie Freeloader", f.txb_Musica.Text)
+                 f.txb_Musica.Text = "Freddie"
+                 Tocar(f.pic_GravarM)
+                 Assert.Equal("Freddie", f.lsv_Musicas.Items(1).SubItems(2).Text)
+                 f.lsv_Musicas.Items(1).Selected = True
+                 Responder(MsgBoxResult.Yes)
+                 Tocar(f.bt_ApagarM)
+                 Assert.Equal(2, f.lsv_Musicas.Items.Count)
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Musicas WHERE del = 1 AND mus_Nome = 'Freddie'"))
+                 Tocar(f.bt_NovoM)
+                 Assert.Equal("4", f.txb_NumeroM.Text)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrecoAnoTempoEDataAceitamSoOQueLhesCabeEMarcamAAlteracao()
+        NaUI(Sub()
+                 Lista()
+                 Dim f As F_CD = NovoCd("Kind of Blue", "1959")
+                 Assert.False(f.bt_Gravar.Visible)
+                 f.txb_Custo.Text = "" : f.txb_Ano.Text = ""
+                 Teclar(f.txb_Custo, "1x3" & DecSep & "5" & DecSep & "0")
+                 Teclar(f.txb_Ano, "19a5")
+                 Assert.Equal("13" & DecSep & "50", f.txb_Custo.Text)
+                 Assert.Equal("195", f.txb_Ano.Text)
+                 Assert.True(f.bt_Gravar.Visible)
+                 Botao(f.ToolBar, 1)
+                 Assert.False(f.bt_Gravar.Visible)
+                 f.chk_Data.Checked = True
+                 Assert.True(f.bt_Gravar.Visible)
+                 Botao(f.ToolBar, 1)
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM CDS WHERE cd_Preco = 13.5 AND cd_Ano = 195 AND cd_Data IS NULL"))
+                 f.Close()
+                 Dim g As F_CD = NovoCd("Birth of the Cool", "1957")
+                 g.Close()
+                 g.VerDetalhe(Valor("SELECT cd_Cod FROM CDS WHERE cd_Titulo = 'Kind of Blue'"))
+                 g.VerDetalhe(Valor("SELECT cd_Cod FROM CDS WHERE cd_Titulo = 'Birth of the Cool'"))
+                 Assert.True(CType(GetType(F_CD).GetField("_dtp_Data", Oculto).GetValue(g), Control).Enabled)
+                 g.Tabs.SelectedIndex = 1
+                 Tocar(g.bt_NovoM) : g.txb_Tempo.Text = ""
+                 Teclar(g.txb_Tempo, "9:2x2:")
+                 Assert.Equal("9:22", g.txb_Tempo.Text)
+             End Sub)
+    End Sub
+
+End Class
