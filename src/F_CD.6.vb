@@ -735,6 +735,7 @@ Partial Public Class F_CD
         bt_Sep2.Style = ToolBarButtonStyle.Separator
         bt_Emprestimo.ImageIndex = 2
         bt_Ajuda.ImageIndex = 5
+        BarraCE(Me, ToolBar)
     End Sub
 
     Public Sub FormIdiomas()

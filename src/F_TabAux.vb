@@ -277,6 +277,7 @@ Public Class F_TabAux
         bt_Cancelar.ImageIndex = 2
         bt_Cancelar.Visible = False
         bt_Apagar.ImageIndex = 3
+        BarraCE(Me, ToolBar)
     End Sub
 
 #End Region
