@@ -78,8 +78,8 @@ Public Class F_Auxiliar
                 strCampoCod = "AuxCar_Cod"
                 strCampoDesc = "AuxCar_Desc"
                 strTabela = "Aux_Caract"
-                strNotIN = "SELECT CDvd_Caract FROM CaractDVD WHERE CDvd_DVD"
-                strInnerJoin = "CaractDVD INNER JOIN Aux_Caract ON CaractDVD.CDvd_Caract = Aux_Caract.AuxCar_Cod WHERE CaractDVD.CDvd_DVD "
+                strNotIN = "SELECT CDvd_Caract FROM CaractDVD WHERE del=0 AND CDvd_DVD"
+                strInnerJoin = "CaractDVD INNER JOIN Aux_Caract ON CaractDVD.CDvd_Caract = Aux_Caract.AuxCar_Cod WHERE CaractDVD.del=0 AND CaractDVD.CDvd_DVD "
 
 
             Case "L"
@@ -359,6 +359,7 @@ Public Class F_Auxiliar
         ToolBar.Buttons.Add(bt_Gravar)
         ToolBar.Buttons.Add(bt_Cancelar)
         ToolBar.ImageList = ImageList
+        BarraCE(Me, ToolBar)
 
         bt_Novo.ImageIndex = 0
 
