@@ -353,14 +353,6 @@ Partial Public Class F_DVDs
 
 #Region " Pesquisa, detalhe e novo "
 
-    '* Junta à pesquisa "AND Campo = valor" (ou LIKE), com o valor como parâmetro
-    Private Shared Sub Criterio(ByVal Cmd As SqlCeCommand, ByVal Campo As String, ByVal Texto As String, Optional ByVal Parecido As Boolean = False)
-        If Trim(Texto) = "" Then Exit Sub
-        Dim p As String = "@p" & Cmd.Parameters.Count
-        Cmd.CommandText &= " AND " & Campo & If(Parecido, " LIKE ", "=") & p
-        Cmd.Parameters.Add(New SqlCeParameter(p, If(Parecido, "%" & Texto.Trim & "%", Texto.Trim)))
-    End Sub
-
     ''' <summary>
     ''' Returns 0 when DVDs were found (the form closes and the list shows them), 1 when there is
     ''' no criterion or the user does not search again, 2 when nothing was found and the user
@@ -397,20 +389,15 @@ Partial Public Class F_DVDs
         Try
             Cmd.CommandText = "SELECT dvd_Cod FROM DVDS WHERE del=0" & Cmd.CommandText
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
-            Dim Cods As New List(Of String)
-            Dim dr As SqlCeDataReader = Cmd.ExecuteReader
-            While dr.Read
-                Cods.Add("'" & dr(0).ToString & "'")
-            End While
-            dr.Close()
-            If Cods.Count = 0 Then
+            Dim Cods As String = CodigosPesquisa(Cmd)
+            If Cods = "" Then
                 ' 292: Sim/Não com Não por omissão
                 If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 292) = MsgBoxResult.No Then Return 1
                 Return 2
             End If
             ' F_Listar.CarregarInfo só recebe texto: leva os códigos encontrados
             Adp_Main.SelectCommand.Parameters.Clear()
-            Adp_Main.SelectCommand.CommandText = strAdp_Main & " AND dvd_Cod IN (" & String.Join(",", Cods.ToArray) & ") ORDER BY dvd_Titulo"
+            Adp_Main.SelectCommand.CommandText = strAdp_Main & " AND dvd_Cod IN (" & Cods & ") ORDER BY dvd_Titulo"
             RegNum = 0
             Recarrega = True
             Me.Close()

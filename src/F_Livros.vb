@@ -1,5 +1,4 @@
 Imports System.Data.SqlServerCe
-Imports System.Text
 
 Partial Public Class F_Livros
     Inherits System.Windows.Forms.Form
@@ -274,53 +273,53 @@ Partial Public Class F_Livros
 
 #Region " Pesquisa / Detalhe / Novo "
 
-    'Condição LIKE para um campo de texto
-    Private Sub CondLike(ByVal strSQL As StringBuilder, ByVal Campo As String, ByVal Texto As String)
-        If Texto.Trim <> "" Then strSQL.Append("Livros." & Campo & " LIKE '%" & Replace(Texto.Trim, "'", "´") & "%' AND ")
-    End Sub
-
-    'Condição IN sobre uma tabela de ligação (autores, géneros)
-    Private Sub CondIN(ByVal strSQL As StringBuilder, ByVal Alterou As Boolean, ByVal Letra As String, ByVal Codigos() As String)
+    'Condição IN sobre uma tabela de ligação (autores, géneros): um dos códigos escolhidos
+    Private Sub CondIN(ByVal Cmd As SqlCeCommand, ByVal Alterou As Boolean, ByVal Letra As String, ByVal Codigos() As String)
+        If Not Alterou OrElse Codigos.Length = 0 Then Exit Sub
         Dim T() As String = TabAux(Letra)
-        If Alterou AndAlso Codigos.Length > 0 Then strSQL.Append("Livros.liv_Cod IN (SELECT " & T(1) & " FROM " & T(0) & " WHERE del=0 AND " & T(2) & " IN ('" & Join(Codigos, "','") & "')) AND ")
+        Dim Ps As New List(Of String)
+        For Each Cod As String In Codigos
+            Ps.Add("@p" & Cmd.Parameters.Count)
+            Cmd.Parameters.Add(New SqlCeParameter(Ps(Ps.Count - 1), Cod))
+        Next
+        Cmd.CommandText &= " AND liv_Cod IN (SELECT " & T(1) & " FROM " & T(0) & " WHERE del=0 AND " & T(2) & " IN (" & String.Join(",", Ps.ToArray) & "))"
     End Sub
 
     ''' <summary>
     ''' As F_CD.Pesquisar: 0 found (the form closes and the list takes the query), 1 no criteria or
-    ''' No, 2 nothing found and Yes. The query is kept as text for fListar.CarregarInfo, so texts
-    ''' go in as literals with the quote replaced, numbers through Val and codes as GUIDs.
+    ''' No, 2 nothing found and Yes. The values go in as parameters; F_Listar.CarregarInfo takes
+    ''' only text, so the list gets the codes of the books found.
     ''' </summary>
     Private Function Pesquisar() As Int16
-        Dim strSQL As New StringBuilder
-        CondLike(strSQL, "liv_Titulo", txb_Titulo.Text)
-        CondLike(strSQL, "liv_ISBN", txb_ISBN.Text)
-        CondLike(strSQL, "liv_Coleccao", txb_Coleccao.Text)
-        CondLike(strSQL, "liv_Numero", txb_Numero.Text)
-        CondLike(strSQL, "liv_Idioma", txb_Idioma.Text)
-        If txb_Ano.Text.Trim <> "" Then strSQL.Append("Livros.liv_Ano =" & Str(Val(txb_Ano.Text)) & " AND ")
-        If txb_Custo.Text.Trim <> "" Then strSQL.Append("Livros.liv_Preco =" & Str(Val(Replace(txb_Custo.Text, DecSep, "."))) & " AND ")
-        If chk_Emprestado.Checked Then strSQL.Append("Livros.liv_Emprest = 1 AND ")
-        If cmb_Editora.SelectedIndex > -1 Then strSQL.Append("Livros.liv_Editora ='" & CType(cmb_Editora.SelectedItem, C_CombosGUID).Codigo.ToString & "' AND ")
-        If Not chk_Data.Checked Then strSQL.Append("Livros.liv_Data ='" & Format(dtp_Data.Value, "MM-dd-yyyy") & "' AND ")
-        If pic_Classif.Text <> "" Then strSQL.Append("Livros.liv_Classif =" & Str(Val(pic_Classif.Text)) & " AND ")
-        CondIN(strSQL, AutAlt, "A", aAutor)
-        CondIN(strSQL, GenAlt, "G", aGenero)
+        Dim Cmd As New SqlCeCommand("", QuerieDBCE)
+        Criterio(Cmd, "liv_Titulo", Replace(txb_Titulo.Text, "'", "´"), True)
+        Criterio(Cmd, "liv_ISBN", Replace(txb_ISBN.Text, "'", "´"), True)
+        Criterio(Cmd, "liv_Coleccao", Replace(txb_Coleccao.Text, "'", "´"), True)
+        Criterio(Cmd, "liv_Numero", Replace(txb_Numero.Text, "'", "´"), True)
+        Criterio(Cmd, "liv_Idioma", Replace(txb_Idioma.Text, "'", "´"), True)
+        Criterio(Cmd, "liv_Ano", txb_Ano.Text)
+        Criterio(Cmd, "liv_Preco", Replace(txb_Custo.Text, DecSep, "."))
+        Criterio(Cmd, "liv_Emprest", If(chk_Emprestado.Checked, "1", ""))
+        If cmb_Editora.SelectedIndex > -1 Then Criterio(Cmd, "liv_Editora", CType(cmb_Editora.SelectedItem, C_CombosGUID).Codigo.ToString)
+        If Not chk_Data.Checked Then Criterio(Cmd, "liv_Data", Format(dtp_Data.Value, "MM-dd-yyyy"))
+        Criterio(Cmd, "liv_Classif", pic_Classif.Text)
+        CondIN(Cmd, AutAlt, "A", aAutor)
+        CondIN(Cmd, GenAlt, "G", aGenero)
 
         ShowWaitCursor(False)
-        If strSQL.Length = 0 Then Return 1
+        If Cmd.Parameters.Count = 0 Then Return 1
         Try
-            ' Mid drops the last "AND "
-            Dim strWhere As String = " AND " & Mid(strSQL.ToString, 1, strSQL.Length - 4)
-            Dim cmdTemp As New SqlCeCommand("SELECT COUNT(1) FROM Livros WHERE Livros.del=0" & strWhere, QuerieDBCE)
+            Cmd.CommandText = "SELECT liv_Cod FROM Livros WHERE del=0" & Cmd.CommandText
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             Adp_Main.SelectCommand.Parameters.Clear()
-            If cmdTemp.ExecuteScalar = 0 Then
+            Dim Cods As String = CodigosPesquisa(Cmd)
+            If Cods = "" Then
                 ' 292 = YesNo + Question + DefaultButton2
                 If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 292) = MsgBoxResult.No Then Return 1
                 Adp_Main.SelectCommand.CommandText = strAdp_Main
                 Return 2
             End If
-            Adp_Main.SelectCommand.CommandText = strAdp_Main & strWhere
+            Adp_Main.SelectCommand.CommandText = strAdp_Main & " AND liv_Cod IN (" & Cods & ")"
             RegNum = 0
             Recarrega = True
             QuerieDBCE.Close()

@@ -1014,6 +1014,25 @@ Module M_FuncoesGerais
 
     End Function
 
+    '* Junta à pesquisa "AND Campo = valor" (ou LIKE), com o valor como parâmetro
+    Public Sub Criterio(ByVal Cmd As SqlCeCommand, ByVal Campo As String, ByVal Texto As String, Optional ByVal Parecido As Boolean = False)
+        If Trim(Texto) = "" Then Exit Sub
+        Dim p As String = "@p" & Cmd.Parameters.Count
+        Cmd.CommandText &= " AND " & Campo & If(Parecido, " LIKE ", "=") & p
+        Cmd.Parameters.Add(New SqlCeParameter(p, If(Parecido, "%" & Texto.Trim & "%", Texto.Trim)))
+    End Sub
+
+    '* Códigos que a pesquisa encontrou, como texto 'a','b' para F_Listar.CarregarInfo ("" se nenhum)
+    Public Function CodigosPesquisa(ByVal Cmd As SqlCeCommand) As String
+        Dim Cods As New List(Of String)
+        Dim dr As SqlCeDataReader = Cmd.ExecuteReader
+        While dr.Read
+            Cods.Add("'" & dr(0).ToString & "'")
+        End While
+        dr.Close()
+        Return String.Join(",", Cods.ToArray)
+    End Function
+
     Public Function ContaRegistos(ByVal MainTableTMP As String, Optional ByVal MainWhereTMP As String = "") As Integer
         Try
             If (QuerieDBCE.State = ConnectionState.Closed) Then
