@@ -93,6 +93,7 @@ Partial Public Class F_CD
 
         ShowWaitCursor(True)
         MostraReg = True
+        CarregarComboGUID("Aux_EditCd", cmb_Editora, "AuxEdCd_Cod", "AuxEdCd_Desc", " del=0 ", False, "", "", "", "")
 
         ' A negative RegNum is clamped to the first row.
         If RegNum < 0 Then RegNum = 0

@@ -75,9 +75,7 @@ Partial Public Class F_DVDs
 #Region " Registo "
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        For i As Integer = 0 To 1
-            CarregarComboGUID(Combos(i, 0), cmbCombos(i), Combos(i, 1), Combos(i, 2), " del=0 ")
-        Next
+        CarregarCombos()
         Recarrega = False
         If ModoDet Then MostraRegistos()
         FormIdiomas()
@@ -127,9 +125,17 @@ Partial Public Class F_DVDs
         Adp_Main.Fill(Dt_Main)
     End Sub
 
+    '* Realizadores e estúdios, lidos de novo a cada registo mostrado (F_TabAux pode tê-los mudado)
+    Private Sub CarregarCombos()
+        For i As Integer = 0 To 1
+            CarregarComboGUID(Combos(i, 0), cmbCombos(i), Combos(i, 1), Combos(i, 2), " del=0 ")
+        Next
+    End Sub
+
     Private Sub MostraRegistos()
         ShowWaitCursor(True)
         MostraReg = True
+        CarregarCombos()
         If RegNum < 0 Then RegNum = 0
         Try
             With Dt_Main.Rows(RegNum)

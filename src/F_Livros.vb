@@ -114,6 +114,7 @@ Partial Public Class F_Livros
     Private Sub MostraRegistos()
         ShowWaitCursor(True)
         MostraReg = True
+        CarregarComboGUID("Aux_EditLiv", cmb_Editora, "AuxEdLiv_Cod", "AuxEdLiv_Desc", " del=0 ", False, "", "", "", "")
         If RegNum < 0 Then RegNum = 0
         Try
             With Dt_Main.Rows(RegNum)

@@ -75,13 +75,11 @@ Public Class GenerosTests
                  Novo(f, "Blue Note")
                  Dim Cd As Guid = Guid.NewGuid
                  Valor("INSERT INTO CDS (cd_Cod, cd_Titulo, cd_Editora) SELECT '" & Cd.ToString & "', 'Somethin Else', AuxEdCD_Cod FROM Aux_EditCD")
-                 'the CD form shown and closed (hidden) as F_Listar does, then shown again after a rename
+                 'the CD form stays open while the publisher is renamed; the next record it loads has the new name
                  fCDs = New F_CD
                  fCDs.VerDetalhe(Cd)
                  fCDs.Show()
-                 fCDs.Close()
                  Mudar(f, "Blue Note", "Verve")
-                 If IsNothing(fCDs) Then fCDs = New F_CD
                  fCDs.VerDetalhe(Cd)
                  fCDs.Show()
                  Assert.Equal("Verve", fCDs.cmb_Editora.Text)
