@@ -23,7 +23,7 @@ Namespace ws_Activacao
         Public Sub New()
             MyBase.New
             ' This is the default endpoint. Assign Url before calling to reach another server.
-            Me.Url = "http://www.activation-host.example/ws/activar/wServ_CodigosApp.asmx"
+            Me.Url = If(System.Configuration.ConfigurationManager.AppSettings("ServidorActivacao"), "http://www.activation-host.example/ws/activar/wServ_CodigosApp.asmx")
         End Sub
         
         ''' <summary>
