@@ -696,7 +696,7 @@ Public Class F_Emprest
 
 		'Quais os critérios de pesquisa ???
 		If cmb_Titulo.Text.Trim <> "" Then
-			SoftStr.Append("Emprestimos.emp_titulo = '" & DirectCast(cmb_Titulo.SelectedItem, C_CombosGUID).Codigo.ToString & "'")
+			SoftStr.Append("Emprestimos.emp_titulo = '" & Replace(DirectCast(cmb_Titulo.SelectedItem, C_CombosGUID).Descricao, "'", "''") & "'")
 			SoftStr.Append(" AND ")
 		End If
 		If cmb_Tipo.Text.Trim <> "" Then
@@ -991,7 +991,8 @@ Public Class F_Emprest
 			' again for new loans.
 			SelectCommand.ExecuteNonQuery()
 
-			Recarrega = True
+			fListar.lst_Main.Items.RemoveAt(fListar.lst_Main.SelectedIndex)
+			Recarrega = False
 			Me.Close()
 
 		Catch ex As SqlCeException
@@ -1229,6 +1230,7 @@ Public Class F_Emprest
 		ToolBar.Buttons.Add(bt_Devolver)
 		ToolBar.Buttons.Add(bt_Ajuda)
 		ToolBar.ImageList = ImageList
+		BarraCE(Me, ToolBar)
 
 		' Image indices follow the order in which images are added to ImageList in
 		' InitializeComponent.

@@ -68,6 +68,7 @@ Public Class F_Idiomas
     End Sub
 
     Private Sub F_Idiomas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        BarraCE(Me)
         lbl_Moeda.Text = LoadResGlobal.GetString(AppIdioma & "_Moeda") & ":"
         lbl_Form.Text = LoadResGlobal.GetString(AppIdioma & "_Idioma")
 

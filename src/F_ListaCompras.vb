@@ -830,7 +830,8 @@ Public Class F_ListaCompras
             sqlcmd.CommandText = "UPDATE ListaCompras SET del=1 WHERE lst_Cod='" & Dt_Main.Rows(RegNum).Item(MainTableKeys).ToString & "'"
             sqlcmd.ExecuteNonQuery()
 
-            Recarrega = True
+            fListar.lst_Main.Items.RemoveAt(fListar.lst_Main.SelectedIndex)
+            Recarrega = False
             Close()
 
         Catch ex As SqlServerCe.SqlCeException
@@ -1006,6 +1007,7 @@ Public Class F_ListaCompras
         ToolBar.Buttons.Add(bt_Adicionar)
         ToolBar.Buttons.Add(bt_Ajuda)
         ToolBar.ImageList = Me.ImageList
+        BarraCE(Me, ToolBar)
 
         bt_Pesquisar.ImageIndex = 3
 

@@ -114,6 +114,7 @@ Public Class F_Listar
             End Select
 
             bt_Apagar.Visible = TipoInfo <> "E"
+            mnu_Apagar.Visible = bt_Apagar.Visible
 
         Catch errSql As SqlServerCe.SqlCeException
             MsgBox(errSql.NativeError & " - " & errSql.Message, vbOKOnly + vbCritical)
@@ -504,7 +505,7 @@ Public Class F_Listar
                 command.ExecuteNonQuery()
 
                 If M_Principal.QuerieDBCE.State = ConnectionState.Closed Then M_Principal.QuerieDBCE.Open()
-                command.CommandText = "SELECT gCmp_Genero FROM GeneroCompra WHERE gCmp_Compra='" & CType(lst_Main.Items(lst_Main.SelectedIndex), C_CombosGUID).Codigo.ToString & "'"
+                command.CommandText = "SELECT gCmp_Genero FROM GeneroCompra WHERE del=0 AND gCmp_Compra='" & CType(lst_Main.Items(lst_Main.SelectedIndex), C_CombosGUID).Codigo.ToString & "'"
                 Dim lGen As SqlServerCe.SqlCeDataReader = command.ExecuteReader
                 While lGen.Read
                     With command
@@ -835,6 +836,7 @@ Public Class F_Listar
         ToolBar.Buttons.Add(bt_Adicionar)
 
         ToolBar.ImageList = ImageList
+        BarraCE(Me, ToolBar)
 
         bt_Pesquisar.ImageIndex = 0
         bt_Ordenar.ImageIndex = 1

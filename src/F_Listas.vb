@@ -150,7 +150,7 @@ Public Class F_Listas
 
                 ' Each genre attached to the shopping entry is copied to the new item's genre
                 ' table under the same genre code.
-                SCmdCE.CommandText = "SELECT gCmp_Genero FROM GeneroCompra WHERE gCmp_Compra='" & trv_Main.SelectedNode.Tag & "'"
+                SCmdCE.CommandText = "SELECT gCmp_Genero FROM GeneroCompra WHERE del=0 AND gCmp_Compra='" & trv_Main.SelectedNode.Tag & "'"
 
                 SDrCE = SCmdCE.ExecuteReader()
 
@@ -161,7 +161,7 @@ Public Class F_Listas
 
                 ' Rows are flagged with del=1 rather than deleted. Every list query filters on
                 ' del=0, so the entry leaves the shopping list.
-                SCmdCE.CommandText = "UPDATE GeneroCompra SET del=1 WHERE gCmp_Cod='" & trv_Main.SelectedNode.Tag & "'"
+                SCmdCE.CommandText = "UPDATE GeneroCompra SET del=1 WHERE gCmp_Compra='" & trv_Main.SelectedNode.Tag & "'"
                 SCmdCE.ExecuteNonQuery()
 
                 SCmdCE.CommandText = "UPDATE ListaCompras SET del=1 WHERE lst_Cod='" & trv_Main.SelectedNode.Tag & "'"
@@ -764,6 +764,7 @@ Public Class F_Listas
         ToolBar.Buttons.Add(bt_Adicionar)
 
         ToolBar.ImageList = ImageList
+        BarraCE(Me, ToolBar)
 
         bt_Emprestar.ImageIndex = 0
         bt_Emprestar.Visible = False

@@ -270,6 +270,7 @@ SairTry:
                     If bExec Then
                         fListar.TipoInfo = "E"
                         fListar.CarregarInfo(0, "SELECT emp_Cod, emp_Titulo, emp_Data FROM Emprestimos WHERE del=0 AND emp_Devolucao <'" & Format(Today, "MM-dd-yyyy") & "' ORDER BY emp_Titulo", "emp_Cod", "emp_Titulo", "emp_Data", LoadResGlobal.GetString(AppIdioma & "_Emprestimos"))
+                        fListar.chk_Todos.Visible = True
                     End If
                     fListar.Show()
                 End If

@@ -208,6 +208,7 @@ Public Class F_Ordenacoes
         ToolBar.Buttons.Add(bt_Ok)
         ToolBar.Buttons.Add(bt_Cancelar)
         ToolBar.ImageList = iLst_Botoes
+        BarraCE(Me, ToolBar)
         ' Image indexes follow the order the images were added to iLst_Botoes.
         bt_Ok.ImageIndex = 0
         bt_Cancelar.ImageIndex = 1

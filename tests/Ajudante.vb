@@ -50,6 +50,7 @@ Public Module Ajudante
             If f.GetType.Name = "MessageBoxForm" AndAlso f.Visible AndAlso f.DialogResult = DialogResult.None Then
                 Mensagens.Add(CStr(f.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
                 f.DialogResult = If(Respostas.Count > 0, CType(Respostas.Dequeue, DialogResult), DialogResult.Cancel)
+                GC.SuppressFinalize(f) 'never disposed; at unload its finalizer would touch a dead owner
             End If
         Next
     End Sub

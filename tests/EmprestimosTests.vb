@@ -1,0 +1,166 @@
+' Loans (F_Emprest from the lists), the overdue question of the start, and the main menu's
+' language, about, help and exit, as a user reaches them.
+Public Class EmprestimosTests
+
+    Private Shared Sub Emprestimos()
+        Listar("E", "Emprestimos", "emp_", "emp_Data")
+    End Sub
+
+    <Fact>
+    Public Sub EmprestaComPrazoVeEditaPesquisaEDevolve()
+        NaUI(Sub()
+                 Cds()
+                 fListar.lst_Main.SelectedIndex = 2
+                 Quando(Of F_Emprest)(Sub(f)
+                                          f.txb_Nome.Text = "Ana"
+                                          f.chk_Dev.Checked = False
+                                          f.cmb_Dias.SelectedIndex = 2
+                                          Botao(f.ToolBar, 1)
+                                      End Sub)
+                 Botao(fListar.ToolBar, 7)
+                 Assert.Equal(Today.AddDays(15), Valor("SELECT emp_Devolucao FROM Emprestimos WHERE emp_CodCD='" & Kind & "'"))
+                 Assert.Equal(True, Valor("SELECT cd_Emprest FROM CDS WHERE cd_Cod='" & Kind & "'"))
+                 Valor("UPDATE CDS SET cd_Emprest=1 WHERE cd_Cod='" & Abbey & "'")
+                 Valor("INSERT INTO Emprestimos (emp_Titulo, emp_Nome, emp_Data, emp_Tipo, emp_CodCD) VALUES ('Abbey Road', 'Rui', '12-01-2008', 2, '" & Abbey & "')")
+                 Emprestimos()
+                 Assert.False(fListar.mnu_Apagar.Visible)
+                 Dim d As F_Emprest = Detalhe(Of F_Emprest)(1)
+                 Assert.Equal("Kind of Blue", d.cmb_Titulo.Text)
+                 d.txb_Obs.Text = "capa riscada"
+                 Botao(d.ToolBar, 1)
+                 Assert.Equal("capa riscada", Valor("SELECT emp_Obs FROM Emprestimos WHERE emp_CodCD='" & Kind & "'"))
+                 'search by title (the titles are those lent)
+                 Responder(MsgBoxResult.No)
+                 Pesquisar(Of F_Emprest)(Sub(p)
+                                             p.cmb_Tipo.SelectedIndex = 1
+                                             p.cmb_Titulo.SelectedIndex = p.cmb_Titulo.FindStringExact("Kind of Blue")
+                                         End Sub)
+                 Assert.StartsWith("Kind of Blue (", Itens(fListar.lst_Main))
+                 Assert.Equal(1, fListar.lst_Main.Items.Count)
+                 Responder(MsgBoxResult.Yes)
+                 Botao(d.ToolBar, 6)
+                 Assert.Equal(False, Valor("SELECT cd_Emprest FROM CDS WHERE cd_Cod='" & Kind & "'"))
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Emprestimos WHERE del=0"))
+                 Assert.Equal(0, fListar.lst_Main.Items.Count)
+             End Sub)
+    End Sub
+
+    'A loan of each CD, due yesterday, today and with no date
+    Private Shared Sub TresEmprestimos()
+        Cds()
+        Dim i As Integer
+        For Each Dev As String In New String() {"'" & Format(Today.AddDays(-1), "MM-dd-yyyy") & "'", "'" & Format(Today, "MM-dd-yyyy") & "'", "NULL"}
+            fListar.lst_Main.SelectedIndex = i
+            Dim Cod As String = CType(fListar.lst_Main.SelectedItem, C_CombosGUID).Codigo.ToString
+            Valor("INSERT INTO Emprestimos (emp_Titulo, emp_Nome, emp_Data, emp_Devolucao, emp_Tipo, emp_NDias, emp_CodCD) VALUES ('T" & i & "', 'Rui', '" & Format(Today.AddDays(-20), "MM-dd-yyyy") & "', " & Dev & ", 2, 0, '" & Cod & "')")
+            i += 1
+        Next
+        fListar.Dispose()
+        fListar = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub AtrasadoOferecidoNoArranqueMarcadoAVermelhoESairFecha()
+        NaUI(Sub()
+                 TresEmprestimos()
+                 Responder(MsgBoxResult.Yes)
+                 Dim m As New F_MenuPrincipal
+                 m.Show()
+                 Bombear(4500)
+                 Assert.Equal(LoadResGlobal.GetString("pt_DataDev"), Mensagens(0))
+                 Assert.StartsWith("T0 (", Itens(fListar.lst_Main))
+                 Assert.Equal(1, fListar.lst_Main.Items.Count)
+                 Assert.True(fListar.chk_Todos.Visible)
+                 'the red label: due yesterday only
+                 For i As Integer = 0 To 2
+                     Dim d As New F_Emprest
+                     d.VerDetalhe(Valor("SELECT emp_Cod FROM Emprestimos WHERE emp_Titulo='T" & i & "'"))
+                     d.Show()
+                     Assert.Equal(i = 0, d.lbl_EmAtraso.Visible)
+                     d.Dispose()
+                 Next
+                 'the menu shows that list again; Tudo brings back every loan
+                 m.mnu_Emprestimos.PerformClick()
+                 Tocar(fListar.chk_Todos, "OnClick")
+                 Assert.Equal(3, fListar.lst_Main.Items.Count)
+                 m.mnu_Sair.PerformClick()
+                 Assert.Null(m.Menu)
+                 Assert.False(m.IsDisposed)
+                 Bombear(4500)
+                 Assert.True(m.IsDisposed)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PesquisaPorNomeEObsEAvisaQuandoNadaEncontra()
+        NaUI(Sub()
+                 TresEmprestimos()
+                 Valor("UPDATE Emprestimos SET emp_Nome='Eva', emp_Obs='Sem capa' WHERE emp_Titulo='T2'")
+                 Emprestimos()
+                 Pesquisar(Of F_Emprest)(Sub(p)
+                                             p.txb_Nome.Text = "Eva"
+                                             p.txb_Obs.Text = "capa"
+                                         End Sub)
+                 Assert.StartsWith("T2 (", Itens(fListar.lst_Main))
+                 Assert.Equal(1, fListar.lst_Main.Items.Count)
+                 Responder(MsgBoxResult.No)
+                 Pesquisar(Of F_Emprest)(Sub(p) p.txb_Nome.Text = "Ninguém")
+                 Assert.Equal(LoadResGlobal.GetString("pt_ResultPesq"), Mensagens(0))
+                 Assert.Equal(1, fListar.lst_Main.Items.Count)
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub IdiomaInglesReetiquetaOsFormsAbertosEMoeda()
+        NaUI(Sub()
+                 Cds()
+                 Dim m As New F_MenuPrincipal
+                 Responder(MsgBoxResult.Ok, MsgBoxResult.Yes)
+                 Quando(Of F_Idiomas)(Sub(i)
+                                          Tocar(i.pic_ES, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                          Tocar(i.pic_UK, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                      End Sub)
+                 m.mnu_Idioma.PerformClick()
+                 Assert.Equal(LoadResGlobal.GetString("pt_IdiomaInd"), Mensagens(0))
+                 Assert.Equal("en", Valor("SELECT AppCon_Idioma FROM App_Config"))
+                 Assert.Equal(LoadResGlobal.GetString("en_Livros"), m.mnu_Livros.Text)
+                 Assert.Equal(LoadResGlobal.GetString("en_Tudo"), fListar.chk_Todos.Text)
+                 Responder(MsgBoxResult.Yes)
+                 Quando(Of F_Idiomas)(Sub(i)
+                                          i.cmb_Moeda.SelectedItem = "$"
+                                          i.Close()
+                                      End Sub)
+                 m.mnu_Idioma.PerformClick()
+                 Assert.Equal("$", SymbMoeda)
+                 Assert.Equal("$", Valor("SELECT AppCon_Moeda FROM App_Config"))
+                 Responder(MsgBoxResult.Yes)
+                 Quando(Of F_Idiomas)(Sub(i) Tocar(i.pic_PT, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+                 m.mnu_Idioma.PerformClick()
+                 Assert.Equal(LoadResGlobal.GetString("pt_Tudo"), fListar.chk_Todos.Text)
+                 m.Dispose()
+             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SobreMostraOsCodigosEAjudaMostraOErroDoForm()
+        NaUI(Sub()
+                 BaseDadosNova()
+                 Dim m As New F_MenuPrincipal
+                 Dim Versao, Pda As String
+                 Quando(Of F_Registo)(Sub(r)
+                                          Versao = r.lbl_Versao.Text
+                                          Pda = r.lbl_PPCID.Text
+                                          r.Close()
+                                      End Sub)
+                 m.mnu_About.PerformClick()
+                 Assert.Equal("v2.11", Versao)
+                 Assert.Matches("^\d{6}-\d{4}$", Pda)
+                 'there is no program here to open a page with
+                 Responder()
+                 m.mnu_Ajuda.PerformClick()
+                 Assert.Equal(1, Mensagens.Count)
+                 m.Dispose()
+             End Sub)
+    End Sub
+
+End Class
