@@ -381,14 +381,7 @@ Partial Public Class F_DVDs
         Criterio(Cmd, "dvd_Classif", pic_Classif.Text)
         ' Nas ligações, o DVD tem de ter um dos valores escolhidos
         For i As Integer = 0 To 3
-            If LigAlt(i) AndAlso aLig(i).Length > 0 Then
-                Dim Ps As New List(Of String)
-                For Each Cod As String In aLig(i)
-                    Ps.Add("@p" & Cmd.Parameters.Count)
-                    Cmd.Parameters.Add(New SqlCeParameter(Ps(Ps.Count - 1), Cod))
-                Next
-                Cmd.CommandText &= " AND dvd_Cod IN (SELECT " & Ligacoes(i, 2) & " FROM " & Ligacoes(i, 1) & " WHERE del=0 AND " & Ligacoes(i, 3) & " IN (" & String.Join(",", Ps.ToArray) & "))"
-            End If
+            If LigAlt(i) AndAlso aLig(i).Length > 0 Then CriterioLigacao(Cmd, "dvd_Cod", Ligacoes(i, 1), Ligacoes(i, 2), Ligacoes(i, 3), aLig(i))
         Next
         ShowWaitCursor(False)
         If Cmd.Parameters.Count = 0 Then Return 1

@@ -278,12 +278,7 @@ Partial Public Class F_Livros
     Private Sub CondIN(ByVal Cmd As SqlCeCommand, ByVal Alterou As Boolean, ByVal Letra As String, ByVal Codigos() As String)
         If Not Alterou OrElse Codigos.Length = 0 Then Exit Sub
         Dim T() As String = TabAux(Letra)
-        Dim Ps As New List(Of String)
-        For Each Cod As String In Codigos
-            Ps.Add("@p" & Cmd.Parameters.Count)
-            Cmd.Parameters.Add(New SqlCeParameter(Ps(Ps.Count - 1), Cod))
-        Next
-        Cmd.CommandText &= " AND liv_Cod IN (SELECT " & T(1) & " FROM " & T(0) & " WHERE del=0 AND " & T(2) & " IN (" & String.Join(",", Ps.ToArray) & "))"
+        CriterioLigacao(Cmd, "liv_Cod", T(0), T(1), T(2), Codigos)
     End Sub
 
     ''' <summary>

@@ -1022,6 +1022,16 @@ Module M_FuncoesGerais
         Cmd.Parameters.Add(New SqlCeParameter(p, If(Parecido, "%" & Texto.Trim & "%", Texto.Trim)))
     End Sub
 
+    '* Junta à pesquisa "AND CampoCod IN (...)": o registo tem, na tabela de ligação, um dos códigos (parâmetros)
+    Public Sub CriterioLigacao(ByVal Cmd As SqlCeCommand, ByVal CampoCod As String, ByVal Tabela As String, ByVal CampoRegisto As String, ByVal CampoLigado As String, ByVal Codigos() As String)
+        Dim Ps As New List(Of String)
+        For Each Cod As String In Codigos
+            Ps.Add("@p" & Cmd.Parameters.Count)
+            Cmd.Parameters.Add(New SqlCeParameter(Ps(Ps.Count - 1), Cod))
+        Next
+        Cmd.CommandText &= " AND " & CampoCod & " IN (SELECT " & CampoRegisto & " FROM " & Tabela & " WHERE del=0 AND " & CampoLigado & " IN (" & String.Join(",", Ps.ToArray) & "))"
+    End Sub
+
     '* Códigos que a pesquisa encontrou, como texto 'a','b' para F_Listar.CarregarInfo ("" se nenhum)
     Public Function CodigosPesquisa(ByVal Cmd As SqlCeCommand) As String
         Dim Cods As New List(Of String)

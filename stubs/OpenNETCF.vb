@@ -8,7 +8,6 @@ Namespace Global.OpenNETCF.WinAPI
     Public Class Core
         Public Enum KeyDisposition
             Created = 1
-            OpenedExisting = 2
         End Enum
 
         'Opens the file with this machine's default program

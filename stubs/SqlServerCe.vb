@@ -7,7 +7,6 @@ Imports SqliteStandIn
 Namespace Global.System.Data.SqlServerCe
 
     Public Class SqlCeConnection
-        Implements IDisposable
 
         Friend Sqlite As SqliteConnection
         Private mConnectionString As String
@@ -44,10 +43,6 @@ Namespace Global.System.Data.SqlServerCe
         Public Function BeginTransaction() As SqlCeTransaction
             Return New SqlCeTransaction(Me)
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Sqlite.Dispose()
-        End Sub
     End Class
 
     Public Class SqlCeTransaction
