@@ -27,8 +27,8 @@ Partial Public Class F_MenuPrincipal
         ' splash image.
         ShowWaitCursor(True)
         Me.Hide()
-        ' The title is blanked while IsRunning is called with it, so this form is not carrying the
-        ' text it passes; it is put back only when IsRunning returns False.
+        ' The title is blanked while IsRunning looks for another copy of the program (a process
+        ' running its file); it is put back only when IsRunning returns False.
         Me.Text = "MobileTeca v2.1"
         Dim TextoA As String = Me.Text
         Me.Text = ""

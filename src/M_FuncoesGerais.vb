@@ -248,9 +248,15 @@ Module M_FuncoesGerais
 
 
     Public Function IsRunning(ByVal WindowName As String) As Boolean
-        Dim lHandle As Int32 = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName).Length - 1
+        Dim lHandle As Int32 = 0
+        For Each p As Process In Process.GetProcesses
+            Try
+                If p.Id <> Process.GetCurrentProcess.Id AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(System.Reflection.Assembly.GetExecutingAssembly.ManifestModule.Name & Chr(0)) Then lHandle = p.Id
+            Catch
+            End Try
+        Next
         If lHandle <> 0 Then
-            'Window is running...trying to restore and focus it.
+            'Another process runs this program's file: that copy is left as it is, this one ends.
             Return True
         End If
         Return False
@@ -356,7 +362,7 @@ Module M_FuncoesGerais
             Dim guid As Guid = Guid.Empty
 
             Try
-                'Acquire a crypto context using the default key container.
+                'Random bytes from the framework's cryptographic generator.
                 bytes = New Byte(ConstValues.ByteArraySize - 1) {}
 
                 System.Security.Cryptography.RandomNumberGenerator.Create.GetBytes(bytes)

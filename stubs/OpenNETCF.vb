@@ -10,11 +10,10 @@ Namespace Global.OpenNETCF.WinAPI
             Created = 1
         End Enum
 
-        'Opens the file with this machine's default program
+        'Hands the file (and its args) to the desktop's opener, xdg-open, which opens it with the
+        'default program; with no opener the caller gets the error
         Public Shared Sub ShellExecute(ByVal fileName As String, ByVal args As String)
-            Dim Info As New ProcessStartInfo(fileName, args)
-            Info.UseShellExecute = True
-            Process.Start(Info)
+            Process.Start(New ProcessStartInfo("xdg-open", ("""" & fileName & """ " & args).Trim) With {.UseShellExecute = False})
         End Sub
     End Class
 

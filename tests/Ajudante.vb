@@ -85,6 +85,26 @@ Public Module Ajudante
         Assert.True(M_Principal.Main())
     End Sub
 
+    'The file that Accao hands to xdg-open: a stand-in on PATH writes down its argument
+    Public Function PaginaAberta(ByVal Accao As Action) As String
+        Dim Pasta As String = IO.Path.Combine(IO.Path.GetTempPath, "xdg-open" & Process.GetCurrentProcess.Id)
+        Dim Nota As String = IO.Path.Combine(Pasta, "pagina")
+        If Not IO.Directory.Exists(Pasta) Then
+            IO.Directory.CreateDirectory(Pasta)
+            IO.File.WriteAllText(IO.Path.Combine(Pasta, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & Nota & ".tmp && mv " & Nota & ".tmp " & Nota & vbLf)
+            Process.Start("chmod", "+x " & IO.Path.Combine(Pasta, "xdg-open")).WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", Pasta & ":" & Environment.GetEnvironmentVariable("PATH"))
+        End If
+        IO.File.Delete(Nota)
+        Accao()
+        Dim Fim As Date = Now.AddSeconds(5)
+        While Not IO.File.Exists(Nota) AndAlso Now < Fim
+            Thread.Sleep(20)
+        End While
+        PaginaAberta = IO.File.ReadAllText(Nota).Trim
+        Assert.True(IO.File.Exists(PaginaAberta), PaginaAberta)
+    End Function
+
     'One value read with the program's own connection
     Public Function Valor(ByVal Sql As String) As Object
         Dim Cmd As New System.Data.SqlServerCe.SqlCeCommand(Sql, QuerieDBCE)

@@ -22,4 +22,24 @@ Public Class ArranqueTests
              End Sub)
     End Sub
 
+    'A second start while a first copy (its own process) runs: the second says goodbye and ends,
+    'the first goes on
+    <Fact>
+    Public Sub SegundoArranqueTerminaEDeixaOPrimeiro()
+        NaUI(Sub()
+                 BaseDadosNova()
+                 Dim Primeiro As Process = Process.Start(New ProcessStartInfo("mono", """" & GetAppPath() & "MobileTecaV2.exe""") With {.UseShellExecute = False})
+                 Try
+                     Bombear(500)
+                     Dim f As New F_MenuPrincipal
+                     f.Show()
+                     Bombear(4500)
+                     Assert.True(f.IsDisposed)
+                     Assert.False(Primeiro.HasExited)
+                 Finally
+                     Primeiro.Kill()
+                 End Try
+             End Sub)
+    End Sub
+
 End Class

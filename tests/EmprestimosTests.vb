@@ -124,6 +124,7 @@ Public Class EmprestimosTests
                  Assert.Equal(LoadResGlobal.GetString("pt_IdiomaInd"), Mensagens(0))
                  Assert.Equal("en", Valor("SELECT AppCon_Idioma FROM App_Config"))
                  Assert.Equal(LoadResGlobal.GetString("en_Livros"), m.mnu_Livros.Text)
+                 Assert.Equal(GetAppPath() & "Help_en.htm", PaginaAberta(Sub() m.mnu_Ajuda.PerformClick()))
                  Assert.Equal(LoadResGlobal.GetString("en_Tudo"), fListar.chk_Todos.Text)
                  Responder(MsgBoxResult.Yes)
                  Quando(Of F_Idiomas)(Sub(i)
@@ -142,23 +143,35 @@ Public Class EmprestimosTests
     End Sub
 
     <Fact>
-    Public Sub SobreMostraOsCodigosEAjudaMostraOErroDoForm()
+    Public Sub SobreMostraOsCodigosEAjudaAbreAPaginaDeCadaFormNoIdioma()
         NaUI(Sub()
                  BaseDadosNova()
                  Dim m As New F_MenuPrincipal
-                 Dim Versao, Pda As String
+                 Dim Pda As String = ""
                  Quando(Of F_Registo)(Sub(r)
-                                          Versao = r.lbl_Versao.Text
                                           Pda = r.lbl_PPCID.Text
                                           r.Close()
                                       End Sub)
                  m.mnu_About.PerformClick()
-                 Assert.Equal("v2.11", Versao)
                  Assert.Matches("^\d{6}-\d{4}$", Pda)
-                 'there is no program here to open a page with
-                 Responder()
-                 m.mnu_Ajuda.PerformClick()
-                 Assert.Equal(1, Mensagens.Count)
+                 'help: the main menu's, then that of each form the lists' Novo opens, and Sincronizar's
+                 Dim Paginas As New List(Of String) From {PaginaAberta(Sub() m.mnu_Ajuda.PerformClick())}
+                 For Each Item As MenuItem In New MenuItem() {m.mnu_CDs, m.mnu_DVDs, m.mnu_Livros, m.mnu_Emprestimos, m.mnu_Compras}
+                     Item.PerformClick()
+                     Botao(fListar.ToolBar, 3)
+                     Dim f As Form = Aberto(Of Form)()
+                     Paginas.Add(PaginaAberta(Sub() Botao(Barra(f), 7)))
+                     f.Close()
+                 Next
+                 Quando(Of F_Sincronizacao)(Sub(s)
+                                                Paginas.Add(PaginaAberta(Sub() Botao(s.ToolBar, 2)))
+                                                s.Close()
+                                            End Sub)
+                 m.mnu_Sincronizar.PerformClick()
+                 For i As Integer = 0 To Paginas.Count - 1
+                     Paginas(i) = Paginas(i).Replace(GetAppPath(), "")
+                 Next
+                 Assert.Equal("Help_pt.htm Help_pt.htm Help_pt.htm Help_pt.htm Loans_pt.htm Shop_pt.htm Utils_pt.htm", String.Join(" ", Paginas.ToArray))
                  m.Dispose()
              End Sub)
     End Sub

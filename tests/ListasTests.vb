@@ -42,14 +42,17 @@ Friend Module Toques
     Sub Pesquisar(Of T As Form)(ByVal Preencher As Action(Of T))
         Quando(Of T)(Sub(p)
                          Preencher(p)
-                         Dim Ok As Control = Nothing
-                         For Each Ok In p.Controls
-                             If TypeOf Ok Is ToolBar Then Exit For
-                         Next
-                         Botao(Ok, 3)
+                         Botao(Barra(p), 3)
                      End Sub)
         Botao(fListar.ToolBar, 0)
     End Sub
+
+    'The form's toolbar
+    Function Barra(ByVal f As Form) As ToolBar
+        For Each c As Control In f.Controls
+            If TypeOf c Is ToolBar Then Return c
+        Next
+    End Function
 
     'Ver Detalhe of the list's row i: the form it opens
     Function Detalhe(Of T As Form)(ByVal i As Integer) As T
