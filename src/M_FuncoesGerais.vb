@@ -251,12 +251,13 @@ Module M_FuncoesGerais
         Dim lHandle As Int32 = 0
         For Each p As Process In Process.GetProcesses
             Try
-                If p.Id <> Process.GetCurrentProcess.Id AndAlso IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(System.Reflection.Assembly.GetExecutingAssembly.ManifestModule.Name & Chr(0)) Then lHandle = p.Id
+                If p.Id <> Process.GetCurrentProcess.Id AndAlso p.ProcessName.StartsWith("mono") AndAlso _
+                   IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(System.Reflection.Assembly.GetExecutingAssembly.ManifestModule.Name & Chr(0)) Then lHandle = p.Id
             Catch
             End Try
         Next
         If lHandle <> 0 Then
-            'Another process runs this program's file: that copy is left as it is, this one ends.
+            'Another mono process runs this program's file: that copy is left as it is, this one ends.
             Return True
         End If
         Return False
