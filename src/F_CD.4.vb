@@ -93,7 +93,6 @@ Partial Public Class F_CD
 
         ShowWaitCursor(True)
         MostraReg = True
-        CarregarComboGUID("Aux_EditCd", cmb_Editora, "AuxEdCd_Cod", "AuxEdCd_Desc", " del=0 ", False, "", "", "", "")
 
         ' A negative RegNum is clamped to the first row.
         If RegNum < 0 Then RegNum = 0
@@ -135,8 +134,9 @@ Partial Public Class F_CD
             If Tabs.SelectedIndex = 1 Then
                 Try
                     Adp_Musicas = New SqlCeDataAdapter("SELECT * FROM Musicas WHERE del=0 AND mus_CD='" & Dt_Main.Rows(RegNum).Item(MainTableKeys).ToString() & "' ORDER BY mus_Numero", QuerieDBCE)
+                    Dt_Musicas.Clear()
                     Adp_Musicas.Fill(Dt_Musicas)
-                    If Dt_Musicas.Rows.Count > 0 Then CarregarLsvM()
+                    CarregarLsvM()
                 Catch ex As SqlCeException
                     MsgBox(ex.NativeError & " - " & ex.Message & ControlChars.Lf & ControlChars.Lf & ex.Source, MsgBoxStyle.Critical)
                 Catch

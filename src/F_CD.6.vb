@@ -502,13 +502,12 @@ Partial Public Class F_CD
                 Else
                     Adp_Musicas = New SqlCeDataAdapter("SELECT * FROM Musicas WHERE del=0 AND mus_CD='" & Guid.Empty.ToString & "'  ORDER BY mus_Numero", QuerieDBCE)
                 End If
+                Dt_Musicas.Clear()
                 Adp_Musicas.Fill(Dt_Musicas)
                 ' The primary key on mus_Cod is set after the fill, because Fill creates the
                 ' columns.
                 Dt_Musicas.PrimaryKey = New DataColumn() {Dt_Musicas.Columns("mus_Cod")}
-                If Dt_Musicas.Rows.Count > 0 Then
-                    CarregarLsvM()
-                End If
+                CarregarLsvM()
             Catch ex As SqlCeException
                 MsgBox(ex.NativeError.ToString & " - " & ex.Message & vbLf & vbLf & ex.Source, MsgBoxStyle.Critical)
             Catch

@@ -75,7 +75,9 @@ Partial Public Class F_DVDs
 #Region " Registo "
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        CarregarCombos()
+        For i As Integer = 0 To 1
+            CarregarComboGUID(Combos(i, 0), cmbCombos(i), Combos(i, 1), Combos(i, 2), " del=0 ")
+        Next
         Recarrega = False
         If ModoDet Then MostraRegistos()
         FormIdiomas()
@@ -125,17 +127,9 @@ Partial Public Class F_DVDs
         Adp_Main.Fill(Dt_Main)
     End Sub
 
-    '* Realizadores e estúdios, lidos de novo a cada registo mostrado (F_TabAux pode tê-los mudado)
-    Private Sub CarregarCombos()
-        For i As Integer = 0 To 1
-            CarregarComboGUID(Combos(i, 0), cmbCombos(i), Combos(i, 1), Combos(i, 2), " del=0 ")
-        Next
-    End Sub
-
     Private Sub MostraRegistos()
         ShowWaitCursor(True)
         MostraReg = True
-        CarregarCombos()
         If RegNum < 0 Then RegNum = 0
         Try
             With Dt_Main.Rows(RegNum)
@@ -249,17 +243,18 @@ Partial Public Class F_DVDs
             End If
             With vCMD.Parameters
                 .Add(New SqlCeParameter("@cod", DVDCod.ToString))
-                .Add(New SqlCeParameter("@titulo", txb_Titulo.Text.Trim))
-                .Add(New SqlCeParameter("@orig", txb_TituloOrig.Text))
+                ' Straight apostrophes in the texts are stored as "´", as the search looks for them
+                .Add(New SqlCeParameter("@titulo", Replace(txb_Titulo.Text.Trim, "'", "´")))
+                .Add(New SqlCeParameter("@orig", Replace(txb_TituloOrig.Text, "'", "´")))
                 .Add(New SqlCeParameter("@realiz", Codigo(cmb_Realiz)))
-                .Add(New SqlCeParameter("@actores", txb_Actores.Text))
+                .Add(New SqlCeParameter("@actores", Replace(txb_Actores.Text, "'", "´")))
                 .Add(New SqlCeParameter("@estudio", Codigo(cmb_Estudio)))
-                .Add(New SqlCeParameter("@audio", txb_Audio.Text))
-                .Add(New SqlCeParameter("@video", txb_Video.Text))
+                .Add(New SqlCeParameter("@audio", Replace(txb_Audio.Text, "'", "´")))
+                .Add(New SqlCeParameter("@video", Replace(txb_Video.Text, "'", "´")))
                 .Add(New SqlCeParameter("@duracao", Valor(txb_Duracao.Text)))
                 .Add(New SqlCeParameter("@ano", Valor(txb_Ano.Text)))
                 .Add(New SqlCeParameter("@preco", Replace(CEmpty(txb_Custo.Text, "0"), DecSep, ".")))
-                .Add(New SqlCeParameter("@sumario", txb_Sumario.Text))
+                .Add(New SqlCeParameter("@sumario", Replace(txb_Sumario.Text, "'", "´")))
                 ' A data vai no formato mês-dia-ano, ou NULL quando "sem data"
                 .Add(New SqlCeParameter("@data", If(chk_Data.Checked, DBNull.Value, Format(dtp_Data.Value, "MM-dd-yyyy"))))
                 .Add(New SqlCeParameter("@classif", CEmpty(pic_Classif.Text, "0")))
@@ -366,11 +361,11 @@ Partial Public Class F_DVDs
     ''' </summary>
     Private Function Pesquisar() As Int16
         Dim Cmd As New SqlCeCommand("", QuerieDBCE)
-        Criterio(Cmd, "dvd_Titulo", txb_Titulo.Text, True)
-        Criterio(Cmd, "dvd_TituloOrig", txb_TituloOrig.Text, True)
-        Criterio(Cmd, "dvd_Actores", txb_Actores.Text, True)
-        Criterio(Cmd, "dvd_Audio", txb_Audio.Text, True)
-        Criterio(Cmd, "dvd_Video", txb_Video.Text, True)
+        Criterio(Cmd, "dvd_Titulo", Replace(txb_Titulo.Text, "'", "´"), True)
+        Criterio(Cmd, "dvd_TituloOrig", Replace(txb_TituloOrig.Text, "'", "´"), True)
+        Criterio(Cmd, "dvd_Actores", Replace(txb_Actores.Text, "'", "´"), True)
+        Criterio(Cmd, "dvd_Audio", Replace(txb_Audio.Text, "'", "´"), True)
+        Criterio(Cmd, "dvd_Video", Replace(txb_Video.Text, "'", "´"), True)
         Criterio(Cmd, "dvd_Realiz", CNull(Codigo(cmb_Realiz), ""))
         Criterio(Cmd, "dvd_Estudio", CNull(Codigo(cmb_Estudio), ""))
         Criterio(Cmd, "dvd_Duracao", txb_Duracao.Text)
@@ -598,7 +593,7 @@ Partial Public Class F_DVDs
                 Dim Cod As Guid = PocketGuid.NewGuid
                 Dim Cmd As New SqlCeCommand("INSERT INTO " & Combos(Combo, 0) & "(" & Combos(Combo, 1) & ", " & Combos(Combo, 2) & ", ins) VALUES (@cod, @desc, 1)", QuerieDBCE)
                 Cmd.Parameters.Add(New SqlCeParameter("@cod", Cod.ToString))
-                Cmd.Parameters.Add(New SqlCeParameter("@desc", txb_Inserir.Text.Trim))
+                Cmd.Parameters.Add(New SqlCeParameter("@desc", Replace(txb_Inserir.Text.Trim, "'", "´")))
                 If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
                 Cmd.ExecuteNonQuery()
                 QuerieDBCE.Close()
@@ -633,7 +628,7 @@ Partial Public Class F_DVDs
         Alterou()
     End Sub
 
-    Private Sub chk_Data_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Data.CheckStateChanged, dtp_Data.ValueChanged
+    Private Sub chk_Data_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Data.CheckedChanged, dtp_Data.ValueChanged
         dtp_Data.Enabled = Not chk_Data.Checked
         Alterou()
     End Sub

@@ -114,7 +114,6 @@ Partial Public Class F_Livros
     Private Sub MostraRegistos()
         ShowWaitCursor(True)
         MostraReg = True
-        CarregarComboGUID("Aux_EditLiv", cmb_Editora, "AuxEdLiv_Cod", "AuxEdLiv_Desc", " del=0 ", False, "", "", "", "")
         If RegNum < 0 Then RegNum = 0
         Try
             With Dt_Main.Rows(RegNum)
@@ -703,7 +702,7 @@ Partial Public Class F_Livros
         End If
     End Sub
 
-    Private Sub chk_Data_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Data.CheckStateChanged
+    Private Sub chk_Data_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chk_Data.CheckedChanged
         dtp_Data.Enabled = Not chk_Data.Checked
         Alterado(sender, e)
     End Sub

@@ -80,6 +80,10 @@ Public Class CdTests
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM CDS INNER JOIN Aux_EditCD ON cd_Editora = AuxEdCD_Cod WHERE cd_Titulo = 'Kind of Blue' AND cd_Artista = 'Miles Davis' AND cd_Ano = 1959 AND cd_Preco = 12.5 AND cd_NMusicas = 1 AND AuxEdCD_Desc = 'Columbia' AND CDS.ins = 1"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM GeneroCD WHERE del = 0 AND gCd_Genero = '" & Jazz & "'"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod WHERE mus_Nome = 'So What' AND mus_Numero = 1 AND mus_Tempo = '9:22'"))
+                 'Novo after it: no label
+                 f.Close()
+                 Botao(fListar.ToolBar, 3)
+                 Assert.Equal("", f.cmb_Editora.Text)
              End Sub)
     End Sub
 
@@ -161,6 +165,26 @@ Public Class CdTests
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Musicas WHERE del = 1 AND mus_Nome = 'Freddie'"))
                  Tocar(f.bt_NovoM)
                  Assert.Equal("4", f.txb_NumeroM.Text)
+                 'the hidden form reused: another CD's tracks, then this CD's track picked and edited
+                 Tocar(f.pic_CancelarM)
+                 f.Close()
+                 NovoCd("Sem Faixas", "2000").Close()
+                 NovoCd("Birth of the Cool", "1957")
+                 f.Tabs.SelectedIndex = 1
+                 Tocar(f.bt_NovoM) : f.txb_Musica.Text = "Move" : Tocar(f.pic_GravarM)
+                 f.Close()
+                 fListar.lst_Main.SelectedIndex = 0
+                 Botao(fListar.ToolBar, 6)
+                 f.lsv_Musicas.Items(1).Selected = True
+                 Tocar(f.bt_DetalheM)
+                 Assert.Equal("Blue in Green", f.txb_Musica.Text)
+                 f.txb_Tempo.Text = "5:37"
+                 Tocar(f.pic_GravarM)
+                 Assert.Equal("Blue in Green", Valor("SELECT mus_Nome FROM Musicas WHERE mus_Tempo = '5:37'"))
+                 f.Close()
+                 fListar.lst_Main.SelectedIndex = 1
+                 Botao(fListar.ToolBar, 6)
+                 Assert.Equal(0, f.lsv_Musicas.Items.Count)
              End Sub)
     End Sub
 

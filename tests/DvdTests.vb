@@ -60,6 +60,7 @@ Public Class DvdTests
                  Dim f As F_DVDs = Novo()
                  f.txb_Titulo.Text = "O'Matrix"
                  f.txb_Ano.Text = "1999"
+                 f.chk_Data.Checked = True
                  f.txb_Custo.Text = "12" & DecSep & "5"
                  For Each p As Object() In New Object()() {New Object() {f.bt_InserirRea, "Lana"}, New Object() {f.bt_InserirEst, "Warner"}}
                      Tocar(p(0))
@@ -75,7 +76,7 @@ Public Class DvdTests
                  Escolher(f.bt_Caract, "Extras")
                  Tocar(f.ToolBar, f.bt_Gravar)
                  f.Close()
-                 Assert.Equal("O'Matrix (1999)", Lista)
+                 Assert.Equal("O´Matrix (1999)", Lista)
                  Dim Cod As Guid = CType(fListar.lst_Main.Items(0), C_CombosGUID).Codigo
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM DVDS d JOIN Aux_Realiz ON AuxRea_Cod = dvd_Realiz JOIN Aux_Estudios ON AuxEst_Cod = dvd_Estudio " & _
                                         "WHERE AuxRea_Nome = 'Lana' AND AuxEst_Desc = 'Warner' AND dvd_Classif = 4 AND dvd_Preco = 12.5 AND d.ins = 1 AND dvd_Cod = '" & Cod.ToString & "'"))
@@ -84,13 +85,22 @@ Public Class DvdTests
                  'Ver detalhe shows what was saved; an edit is saved and written back to the list
                  Assert.True(f.VerDetalhe(Cod))
                  f.Show()
+                 Assert.False(CType(GetType(F_DVDs).GetField("_dtp_Data", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control).Enabled)
                  Assert.Equal("Lana|Warner|Acção|EN, PT|2|Extras|4", String.Join("|", New String() {f.cmb_Realiz.Text, f.cmb_Estudio.Text, f.txb_Genero.Text, f.txb_Legendas.Text, f.txb_Regiao.Text, f.txb_Caract.Text, f.pic_Classif.Text}))
                  f.txb_Ano.Text = "2000"
                  Escolher(f.bt_Caract)
                  Tocar(f.ToolBar, f.bt_Gravar)
                  f.Close()
-                 Assert.Equal("O'Matrix (2000)", Lista)
+                 Assert.Equal("O´Matrix (2000)", Lista)
                  Assert.Equal("2000 1 0", Valor("SELECT dvd_Ano || ' ' || upd || ' ' || (SELECT COUNT(1) FROM CaractDVD WHERE del = 0) FROM DVDS"))
+                 'Novo after it: no director, no studio; so it shows again after it
+                 f.Iniform()
+                 Assert.Equal("", f.cmb_Realiz.Text & f.cmb_Estudio.Text)
+                 f.txb_Titulo.Text = "Vazio"
+                 Tocar(f.ToolBar, f.bt_Gravar)
+                 f.VerDetalhe(Cod)
+                 f.VerDetalhe(Valor("SELECT dvd_Cod FROM DVDS WHERE dvd_Titulo = 'Vazio'"))
+                 Assert.Equal("", f.cmb_Realiz.Text & f.cmb_Estudio.Text)
                  'the picker offers the removed feature again
                  Dim fa As New F_Auxiliar
                  Assert.True(fa.Iniform("C", "", 1, False, Cod.ToString, 1, 60))
@@ -116,7 +126,7 @@ Public Class DvdTests
                      f.Close()
                  Next
                  'Pesquisar as F_Listar opens it: by title (a quote is only text), by genre, then nothing found
-                 For Each p As Object() In New Object()() {New Object() {"'B", "", "O'Brother (-)"}, New Object() {"", "Thriller", "Speed (-)"}}
+                 For Each p As Object() In New Object()() {New Object() {"'B", "", "O´Brother (-)"}, New Object() {"", "Thriller", "Speed (-)"}}
                      f.bt_Pesquisar_Click(Nothing, Nothing)
                      f.EntraPesq = True
                      f.Show()

@@ -73,19 +73,19 @@ Public Class GenerosTests
                  f.cmb_Tabela.SelectedIndex = 3
                  Assert.Equal("Editora (CD)", f.cmb_Tabela.Text)
                  Novo(f, "Blue Note")
-                 Dim Cd As Guid = Guid.NewGuid
-                 Valor("INSERT INTO CDS (cd_Cod, cd_Titulo, cd_Editora) SELECT '" & Cd.ToString & "', 'Somethin Else', AuxEdCD_Cod FROM Aux_EditCD")
-                 'the CD form stays open while the publisher is renamed; the next record it loads has the new name
-                 fCDs = New F_CD
-                 fCDs.VerDetalhe(Cd)
-                 fCDs.Show()
+                 Valor("INSERT INTO CDS (cd_Cod, cd_Titulo, cd_Editora) SELECT '" & Guid.NewGuid.ToString & "', 'Somethin Else', AuxEdCD_Cod FROM Aux_EditCD")
+                 'the CD form, hidden while the publisher is renamed and then deleted, is dropped: the
+                 'next detail shows the new name, then none
+                 Dim m As New F_MenuPrincipal
+                 m.mnu_CDs.PerformClick()
+                 Detalhe(Of F_CD)(0).Close()
                  Mudar(f, "Blue Note", "Verve")
-                 fCDs.VerDetalhe(Cd)
-                 fCDs.Show()
-                 Assert.Equal("Verve", fCDs.cmb_Editora.Text)
-                 'deleting a publisher that a CD uses leaves the CD with none
+                 Dim c As F_CD = Detalhe(Of F_CD)(0)
+                 Assert.Equal("Verve", c.cmb_Editora.Text)
+                 c.Close()
                  Mudar(f, "Verve", Nothing)
                  Assert.Equal("", Lista(f.lst_Main))
+                 Assert.Equal("", Detalhe(Of F_CD)(0).cmb_Editora.Text)
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM CDS WHERE cd_Editora IS NULL AND upd=1"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Aux_EditCD WHERE del=1"))
              End Sub)

@@ -70,6 +70,7 @@ Public Class LivroTests
                  Clicar(f.pic_Gravar)
                  f.txb_ISBN.Text = "972-21-0001"
                  f.txb_Coleccao.Text = "Obras"
+                 f.chk_Data.Checked = True
                  Botao(f.ToolBar, 1)
                  f.Close()
                  Assert.Equal("Levantado do Chão (-);", Lista())
@@ -84,6 +85,7 @@ Public Class LivroTests
                  Assert.Equal("Romance", f.txb_Genero.Text)
                  Assert.Equal("Caminho", f.cmb_Editora.Text)
                  Assert.Equal("972-21-0001", f.txb_ISBN.Text)
+                 Assert.False(CType(GetType(F_Livros).GetField("_dtp_Data", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control).Enabled)
                  Assert.False(f.bt_Gravar.Visible)
                  f.txb_Ano.Text = "1980"
                  Escolher(f.bt_Autor, "Saramago")
@@ -94,6 +96,9 @@ Public Class LivroTests
                  Assert.Equal(0, fListar.lst_Main.SelectedIndex)
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Livros WHERE liv_Ano=1980 AND upd=1"))
                  Assert.Equal("Saramago", Valor("SELECT AuxAut_Nome FROM AutorLiv INNER JOIN Aux_Autores ON aLiv_Autor = AuxAut_Cod WHERE AutorLiv.del=0"))
+                 'Novo after it: no publisher
+                 Botao(fListar.ToolBar, 3)
+                 Assert.Equal("", f.cmb_Editora.Text)
              End Sub)
     End Sub
 
