@@ -1460,6 +1460,9 @@ Public Class F_Sync
                 PBar.Value = 5 + 80 / UBound(ArrTabelas) * i
                 i = i + 1
             Next
+            'As regiões não estão em ArrTabelas: InfoDefaultPC volta a gravá-las
+            SqlCPC.CommandText = "DELETE FROM Aux_Regioes"
+            SqlCPC.ExecuteNonQuery()
 
             PBar.Value = 95
             Me.lbl_State.Text = LoadResLocal.GetString(AppIdioma & "_Finalizar")
@@ -1556,6 +1559,9 @@ Public Class F_Sync
                 PBar.Value = 5 + 80 / UBound(ArrTabelas) * i
                 i = i + 1
             Next
+            'As regiões não estão em ArrTabelas: InfoDefault volta a gravá-las
+            SqlCePocket.CommandText = "DELETE FROM Aux_Regioes"
+            SqlCePocket.ExecuteNonQuery()
 
             PBar.Value = 90
             Me.lbl_State.Text = LoadResLocal.GetString(AppIdioma & "_Finalizar")

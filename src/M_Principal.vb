@@ -238,7 +238,7 @@ Module M_Principal
         Try
             Cmd = New SqlCeCommand("", QuerieDBCE)
 
-            QuerieDBCE.Open()
+            If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
 
             Cmd.CommandText = "INSERT INTO Actualizacoes (act_cod, act_Data, act_LastPub) VALUES ('" & PocketGuid.NewGuid.ToString & "', '" & Format(Today, "MM-dd-yyyy") & "', 0)"
             Cmd.ExecuteNonQuery()

@@ -21,11 +21,11 @@ Public Class SyncTests
         IO.File.Delete(Escritorio)
         PC(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/BDEscritorio.sql")))
         For Each Sql As String In New String() {
-            "INSERT INTO DVDS (dvd_Cod, dvd_Titulo, dvd_Sumario, dvd_Foto, dvd_Data, ins) VALUES ('22222222-0000-0000-0000-000000000001', 'Aniki-Bóbó', 'Porto,' || char(13, 10) || '1942', X'FFD8', '06-01-2008', 1)",
+            "INSERT INTO DVDS (dvd_Cod, dvd_Titulo, dvd_Sumario, dvd_Foto, dvd_Data, ins) VALUES ('dddddddd-0000-0000-0000-000000000001', 'Aniki-Bóbó', 'Porto,' || char(13, 10) || '1942', X'FFD8', '06-01-2008', 1)",
             "INSERT INTO CDS (cd_Cod, cd_Titulo, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Fado', 1)",
             "INSERT INTO Musicas (mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Barco Negro', 'Amália', 1)",
             "INSERT INTO Livros (liv_Titulo, ins) VALUES ('Os Maias', 1)",
-            "INSERT INTO Emprestimos (emp_Titulo, emp_Nome, emp_Data, emp_Tipo, emp_CodDVD, ins) VALUES ('Aniki-Bóbó', 'Rui', '06-01-2008', 1, '22222222-0000-0000-0000-000000000001', 1)",
+            "INSERT INTO Emprestimos (emp_Titulo, emp_Nome, emp_Data, emp_Tipo, emp_CodDVD, ins) VALUES ('Aniki-Bóbó', 'Rui', '06-01-2008', 1, 'dddddddd-0000-0000-0000-000000000001', 1)",
             "INSERT INTO ListaCompras (lst_Tipo, lst_Titulo, ins) VALUES (3, 'Memorial do Convento', 1)"}
             Valor(Sql)
         Next
@@ -67,12 +67,19 @@ Public Class SyncTests
     End Sub
 
     <Fact>
-    Public Sub LimparPocketEReceberTrazemDeVoltaOsRegistos()
+    Public Sub LimparPocketDuasVezesSincronizarEReceberTrazemDeVoltaOsRegistos()
         NaUI(Sub()
                  Preparar()
                  Correr(Abrir().pic_Enviar)
-                 Correr(Abrir().pic_ApagarPPC)
-                 Assert.Equal(0L, Valor("SELECT COUNT(1) FROM DVDS"))
+                 For Vez As Integer = 1 To 2
+                     Correr(Abrir().pic_ApagarPPC)
+                     Assert.Equal(3, Mensagens.Count)
+                     Assert.Equal("0 1 7", Valor("SELECT (SELECT COUNT(1) FROM DVDS) || ' ' || (SELECT COUNT(1) FROM Actualizacoes) || ' ' || (SELECT COUNT(1) FROM Aux_Regioes)"))
+                 Next
+                 Dim f As F_Sincronizacao = Abrir()
+                 f.cmb_Sentido.SelectedIndex = 1
+                 Correr(f.pic_Sync)
+                 Assert.Equal(2, Mensagens.Count)
                  Correr(Abrir().pic_Receber)
                  Assert.Equal("Barco Negro", Valor("SELECT mus_Nome FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Emprestimos INNER JOIN DVDS ON emp_CodDVD = dvd_Cod WHERE dvd_Foto IS NOT NULL"))
@@ -82,14 +89,17 @@ Public Class SyncTests
     End Sub
 
     <Fact>
-    Public Sub LimparPCDeixaSoOsRegistosDeOrigem()
+    Public Sub LimparPCDuasVezesDeixaSoOsRegistosDeOrigem()
         NaUI(Sub()
                  Preparar()
                  Correr(Abrir().pic_Enviar)
-                 Correr(Abrir().pic_ApagarPC)
-                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
-                 Assert.Equal(1L, PC("SELECT COUNT(1) FROM Actualizacoes"))
-                 Assert.Equal(7L, PC("SELECT COUNT(1) FROM Aux_Regioes"))
+                 For Vez As Integer = 1 To 2
+                     Correr(Abrir().pic_ApagarPC)
+                     Assert.Equal(3, Mensagens.Count)
+                     Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
+                     Assert.Equal(1L, PC("SELECT COUNT(1) FROM Actualizacoes"))
+                     Assert.Equal(7L, PC("SELECT COUNT(1) FROM Aux_Regioes"))
+                 Next
              End Sub)
     End Sub
 
@@ -98,6 +108,8 @@ Public Class SyncTests
         NaUI(Sub()
                  Preparar()
                  Correr(Abrir().pic_Enviar)
+                 'the office program writes its keys in upper case
+                 PC("UPDATE DVDS SET dvd_Cod = upper(dvd_Cod)")
                  For Sentido As Integer = 0 To 1
                      'the DVD changed on both sides; a new CD track on the handheld; the book deleted on the office
                      Valor("UPDATE DVDS SET dvd_Titulo = 'Pocket', upd = 1")
