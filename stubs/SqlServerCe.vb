@@ -111,8 +111,6 @@ Namespace Global.System.Data.SqlServerCe
     End Class
 
     Public Class SqlCeCommand
-        Implements IDisposable
-
         Public CommandText As String
         Public Connection As SqlCeConnection
         Public Transaction As SqlCeTransaction
@@ -164,7 +162,7 @@ Namespace Global.System.Data.SqlServerCe
         Public Sub Prepare()
         End Sub
 
-        Public Sub Dispose() Implements IDisposable.Dispose
+        Public Sub Dispose()
         End Sub
     End Class
 

@@ -1,62 +1,31 @@
-Imports System.Reflection
-
-' The CD form (F_CD) as the CD list opens it: a new CD with publisher, genre and tracks, its detail,
+' The CD form (F_CD) as Menu > CDs opens it: a new CD with publisher, genre and tracks, its detail,
 ' then required fields, the search, the track list and the keys the number fields take.
 Public Class CdTests
-
-    Private Const Oculto As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-
-    'A toolbar button pressed, as the form's ToolBar_ButtonClick receives it
-    Private Shared Sub Botao(ByVal tb As ToolBar, ByVal i As Integer)
-        GetType(ToolBar).GetMethod("OnButtonClick", Oculto).Invoke(tb, New Object() {New ToolBarButtonClickEventArgs(tb.Buttons(i))})
-    End Sub
-
-    'A tap on a picture button
-    Private Shared Sub Tocar(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", Oculto).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
 
     'Keys typed: those the form's KeyPress lets through reach the text box
     Private Shared Sub Teclar(ByVal t As TextBox, ByVal Teclas As String)
         For Each c As Char In Teclas
             Dim e As New KeyPressEventArgs(c)
-            GetType(Control).GetMethod("OnKeyPress", Oculto).Invoke(t, New Object() {e})
+            Tocar(t, "OnKeyPress", e)
             If Not e.Handled Then t.Text &= c
         Next
     End Sub
 
-    'The list as the menu CDs opens it, on a fresh database with the CD genres Jazz and Modal
+    'The CD list as Menu > CDs opens it, on a fresh database with the CD genres Jazz and Modal
     Private Shared Sub Lista()
         BaseDadosNova()
-        Valor("INSERT INTO Aux_Generos (gen_Cod, gen_Desc, gen_Tipo) VALUES ('" & Jazz & "', 'Jazz', 2)")
-        Valor("INSERT INTO Aux_Generos (gen_Cod, gen_Desc, gen_Tipo) VALUES ('" & Modal & "', 'Modal', 2)")
-        fListar = New F_Listar
-        fListar.TipoInfo = "C"
-        fListar.CarregarInfo(0, "SELECT cd_Cod, cd_Titulo, cd_Ano FROM CDS WHERE del=0 ORDER BY cd_Titulo", "cd_Cod", "cd_Titulo", "cd_Ano", "CDs")
-        fListar.Show()
-    End Sub
-    Private Shared ReadOnly Jazz As String = Guid.NewGuid.ToString, Modal As String = Guid.NewGuid.ToString
-
-    'Genres as the picker (F_Auxiliar "G") leaves them in the form
-    Private Shared Sub Generos(ByVal f As F_CD, ByVal ParamArray Cods() As String)
-        GetType(F_CD).GetField("aGenero", Oculto).SetValue(f, Cods)
-        GetType(F_CD).GetField("GenAlt", Oculto).SetValue(f, True)
+        Valor("INSERT INTO Aux_Generos (gen_Desc, gen_Tipo) VALUES ('Jazz', 2)")
+        Valor("INSERT INTO Aux_Generos (gen_Desc, gen_Tipo) VALUES ('Modal', 2)")
+        Principal.mnu_CDs.PerformClick()
     End Sub
 
-    'Novo in the list, title, artist, year and price, Gravar
+    'Novo in the list, title, artist, year, price and genres, Gravar
     Private Shared Function NovoCd(ByVal Titulo As String, ByVal Ano As String, ByVal ParamArray Gen() As String) As F_CD
         Botao(fListar.ToolBar, 3)
         NovoCd = fCDs
         NovoCd.txb_Titulo.Text = Titulo : NovoCd.txb_Artista.Text = "Miles Davis" : NovoCd.txb_Ano.Text = Ano : NovoCd.txb_Custo.Text = "12.5"
-        If Gen.Length > 0 Then Generos(NovoCd, Gen)
+        If Gen.Length > 0 Then Escolher(NovoCd.bt_Genero, Gen)
         Botao(NovoCd.ToolBar, 1)
-    End Function
-
-    Private Shared Function Itens() As String
-        Itens = ""
-        For Each i As Object In fListar.lst_Main.Items
-            Itens &= i.ToString & ";"
-        Next
     End Function
 
     <Fact>
@@ -67,18 +36,18 @@ Public Class CdTests
                  Dim f As F_CD = fCDs
                  f.txb_Titulo.Text = "Kind of Blue" : f.txb_Artista.Text = "Miles Davis" : f.txb_Ano.Text = "1959" : f.txb_Custo.Text = "12.5"
                  Tocar(f.bt_Inserir) : f.txb_Inserir.Text = "Columbia" : Tocar(f.pic_Gravar)
-                 Generos(f, Jazz)
+                 Escolher(f.bt_Genero, "Jazz")
                  Botao(f.ToolBar, 1)
                  f.Tabs.SelectedIndex = 1
                  Tocar(f.bt_NovoM) : f.txb_Musica.Text = "So What" : f.txb_Tempo.Text = "9:22" : Tocar(f.pic_GravarM)
                  f.Close()
-                 Assert.Equal("Kind of Blue (1959);", Itens)
+                 Assert.Equal("Kind of Blue (1959);", Itens(fListar.lst_Main))
                  Botao(fListar.ToolBar, 6)
                  Assert.Equal("Columbia", f.cmb_Editora.Text)
                  Assert.Equal("Jazz", f.txb_Genero.Text)
                  Assert.Equal(1, f.lsv_Musicas.Items.Count)
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM CDS INNER JOIN Aux_EditCD ON cd_Editora = AuxEdCD_Cod WHERE cd_Titulo = 'Kind of Blue' AND cd_Artista = 'Miles Davis' AND cd_Ano = 1959 AND cd_Preco = 12.5 AND cd_NMusicas = 1 AND AuxEdCD_Desc = 'Columbia' AND CDS.ins = 1"))
-                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM GeneroCD WHERE del = 0 AND gCd_Genero = '" & Jazz & "'"))
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM GeneroCD INNER JOIN Aux_Generos ON gCd_Genero = gen_Cod WHERE GeneroCD.del = 0 AND gen_Desc = 'Jazz'"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod WHERE mus_Nome = 'So What' AND mus_Numero = 1 AND mus_Tempo = '9:22'"))
                  'Novo after it: no label
                  f.Close()
@@ -113,17 +82,17 @@ Public Class CdTests
     Public Sub PesquisaPorTituloAnoEGeneroEAvisaQuandoNadaEncontra()
         NaUI(Sub()
                  Lista()
-                 NovoCd("Kind of Blue", "1959", Modal).Close()
-                 NovoCd("Jazz at Massey Hall", "1953", Jazz).Close()
+                 NovoCd("Kind of Blue", "1959", "Modal").Close()
+                 NovoCd("Jazz at Massey Hall", "1953", "Jazz").Close()
                  Dim Procurar = Function(Criterios As Action(Of F_CD)) As String
                                     Botao(fListar.ToolBar, 0)
                                     Criterios(fCDs)
                                     Botao(fCDs.ToolBar, 3)
-                                    Return Itens()
+                                    Return Itens(fListar.lst_Main)
                                 End Function
                  Assert.Equal("Kind of Blue (1959);", Procurar(Sub(f) f.txb_Titulo.Text = "blue"))
                  Assert.Equal("Jazz at Massey Hall (1953);", Procurar(Sub(f) f.txb_Ano.Text = "1953"))
-                 Assert.Equal("Kind of Blue (1959);", Procurar(Sub(f) Generos(f, Modal)))
+                 Assert.Equal("Kind of Blue (1959);", Procurar(Sub(f) Escolher(f.bt_Genero, "Modal")))
                  'the genre of the last search is not kept as a hidden criterion
                  Assert.Equal("Jazz at Massey Hall (1953);", Procurar(Sub(f) f.txb_Titulo.Text = "massey"))
                  Responder(MsgBoxResult.Yes)
@@ -134,7 +103,7 @@ Public Class CdTests
                  fCDs.txb_Titulo.Text = "zzz"
                  Botao(fCDs.ToolBar, 3)
                  Assert.False(fCDs.Visible)
-                 Assert.Equal("Jazz at Massey Hall (1953);", Itens)
+                 Assert.Equal("Jazz at Massey Hall (1953);", Itens(fListar.lst_Main))
              End Sub)
     End Sub
 
@@ -211,7 +180,7 @@ Public Class CdTests
                  g.Close()
                  g.VerDetalhe(Valor("SELECT cd_Cod FROM CDS WHERE cd_Titulo = 'Kind of Blue'"))
                  g.VerDetalhe(Valor("SELECT cd_Cod FROM CDS WHERE cd_Titulo = 'Birth of the Cool'"))
-                 Assert.True(CType(GetType(F_CD).GetField("_dtp_Data", Oculto).GetValue(g), Control).Enabled)
+                 Assert.True(CType(Campo(g, "_dtp_Data").GetValue(g), Control).Enabled)
                  g.Tabs.SelectedIndex = 1
                  Tocar(g.bt_NovoM) : g.txb_Tempo.Text = ""
                  Teclar(g.txb_Tempo, "9:2x2:")

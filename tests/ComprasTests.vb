@@ -23,7 +23,7 @@ Public Class ComprasTests
     Public Sub ComprasDeCadaTipoComGenerosEditamPesquisamEApagam()
         NaUI(Sub()
                  BaseDadosNova()
-                 Listar("L", "ListaCompras", "lst_", "")
+                 Principal.mnu_Compras.PerformClick()
                  NovaCompra(0, "Matrix", "Ficção")
                  NovaCompra(1, "Nevermind", "Grunge")
                  NovaCompra(2, "Ensaio", "Romance")
@@ -67,7 +67,7 @@ Public Class ComprasTests
         NaUI(Sub()
                  Cds()
                  Compra(Guid.NewGuid.ToString, 2, "Nevermind")
-                 Listar("L", "ListaCompras", "lst_", "")
+                 Principal.mnu_Compras.PerformClick()
                  Responder(MsgBoxResult.Yes)
                  Botao(fListar.ToolBar, 9)
                  Passou("CDS", "cd_Titulo = 'Nevermind'", "GeneroCD ON gCd_CD = cd_Cod")
@@ -81,8 +81,8 @@ Public Class ComprasTests
                  Assert.Equal(0, fListar.lst_Main.Items.Count)
                  'from the article tree
                  Compra(Guid.NewGuid.ToString, 1, "Matrix")
-                 Dim a As New F_Listas
-                 a.Show()
+                 Principal.mnu_Artigos.PerformClick()
+                 Dim a As F_Listas = Aberto(Of F_Listas)()
                  a.cmb_Tipos.SelectedIndex = 3
                  a.trv_Main.SelectedNode = a.trv_Main.Nodes(0).Nodes(0)
                  Responder(MsgBoxResult.Yes)

@@ -3,7 +3,7 @@
 Public Class EmprestimosTests
 
     Private Shared Sub Emprestimos()
-        Listar("E", "Emprestimos", "emp_", "emp_Data")
+        Principal.mnu_Emprestimos.PerformClick()
     End Sub
 
     <Fact>
@@ -114,11 +114,11 @@ Public Class EmprestimosTests
     Public Sub IdiomaInglesReetiquetaOsFormsAbertosEMoeda()
         NaUI(Sub()
                  Cds()
-                 Dim m As New F_MenuPrincipal
+                 Dim m As F_MenuPrincipal = Principal
                  Responder(MsgBoxResult.Ok, MsgBoxResult.Yes)
                  Quando(Of F_Idiomas)(Sub(i)
-                                          Tocar(i.pic_ES, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
-                                          Tocar(i.pic_UK, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                                          Tocar(i.pic_ES, "OnMouseDown")
+                                          Tocar(i.pic_UK, "OnMouseDown")
                                       End Sub)
                  m.mnu_Idioma.PerformClick()
                  Assert.Equal(LoadResGlobal.GetString("pt_IdiomaInd"), Mensagens(0))
@@ -135,10 +135,9 @@ Public Class EmprestimosTests
                  Assert.Equal("$", SymbMoeda)
                  Assert.Equal("$", Valor("SELECT AppCon_Moeda FROM App_Config"))
                  Responder(MsgBoxResult.Yes)
-                 Quando(Of F_Idiomas)(Sub(i) Tocar(i.pic_PT, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+                 Quando(Of F_Idiomas)(Sub(i) Tocar(i.pic_PT, "OnMouseDown"))
                  m.mnu_Idioma.PerformClick()
                  Assert.Equal(LoadResGlobal.GetString("pt_Tudo"), fListar.chk_Todos.Text)
-                 m.Dispose()
              End Sub)
     End Sub
 
@@ -146,7 +145,7 @@ Public Class EmprestimosTests
     Public Sub SobreMostraOsCodigosEAjudaAbreAPaginaDeCadaFormNoIdioma()
         NaUI(Sub()
                  BaseDadosNova()
-                 Dim m As New F_MenuPrincipal
+                 Dim m As F_MenuPrincipal = Principal
                  Dim Pda As String = ""
                  Quando(Of F_Registo)(Sub(r)
                                           Pda = r.lbl_PPCID.Text
@@ -172,7 +171,6 @@ Public Class EmprestimosTests
                      Paginas(i) = Paginas(i).Replace(GetAppPath(), "")
                  Next
                  Assert.Equal("Help_pt.htm Help_pt.htm Help_pt.htm Help_pt.htm Loans_pt.htm Shop_pt.htm Utils_pt.htm", String.Join(" ", Paginas.ToArray))
-                 m.Dispose()
              End Sub)
     End Sub
 

@@ -1,99 +1,3 @@
-Imports System.Reflection
-
-' What the list forms' tests share: toolbar buttons, taps, dialogs answered as they open, and the
-' CD list as the menu CDs opens it.
-Friend Module Toques
-
-    Private Const Oculto As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-
-    'A toolbar button pressed, as the form's ToolBar_ButtonClick receives it
-    Sub Botao(ByVal tb As ToolBar, ByVal i As Integer)
-        GetType(ToolBar).GetMethod("OnButtonClick", Oculto).Invoke(tb, New Object() {New ToolBarButtonClickEventArgs(tb.Buttons(i))})
-    End Sub
-
-    'A tap (OnClick, OnMouseDown, OnGotFocus, OnKeyUp...) on a control
-    Sub Tocar(ByVal c As Control, ByVal Evento As String, Optional ByVal e As EventArgs = Nothing)
-        GetType(Control).GetMethod(Evento, Oculto).Invoke(c, New Object() {If(e, EventArgs.Empty)})
-    End Sub
-
-    'Runs Accao on the next form of type T that opens (the dialogs the forms show with ShowDialog).
-    'The program leaves some of these undisposed; Mono's finalizer would then touch their owner,
-    'which the next test's BaseDadosNova has disposed.
-    Sub Quando(Of T As Form)(ByVal Accao As Action(Of T))
-        Dim r As New Timer With {.Interval = 50}
-        AddHandler r.Tick, Sub()
-                               Dim f As T = Aberto(Of T)()
-                               If f Is Nothing OrElse Not f.Visible Then Exit Sub
-                               r.Stop()
-                               GC.SuppressFinalize(f)
-                               Accao(f)
-                           End Sub
-        r.Start()
-    End Sub
-
-    'The last open form of type T
-    Function Aberto(Of T As Form)() As T
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is T Then Aberto = CType(f, T)
-        Next
-    End Function
-
-    'Pesquisar in the list: the search form filled by Preencher, then its OK
-    Sub Pesquisar(Of T As Form)(ByVal Preencher As Action(Of T))
-        Quando(Of T)(Sub(p)
-                         Preencher(p)
-                         Botao(Barra(p), 3)
-                     End Sub)
-        Botao(fListar.ToolBar, 0)
-    End Sub
-
-    'The form's toolbar
-    Function Barra(ByVal f As Form) As ToolBar
-        For Each c As Control In f.Controls
-            If TypeOf c Is ToolBar Then Return c
-        Next
-    End Function
-
-    'Ver Detalhe of the list's row i: the form it opens
-    Function Detalhe(Of T As Form)(ByVal i As Integer) As T
-        fListar.lst_Main.SelectedIndex = i
-        Botao(fListar.ToolBar, 6)
-        Detalhe = Aberto(Of T)()
-    End Function
-
-    'fListar as a menu opens it
-    Sub Listar(ByVal Tipo As String, ByVal Tabela As String, ByVal Pre As String, ByVal Extra As String)
-        fListar = New F_Listar
-        fListar.TipoInfo = Tipo
-        fListar.CarregarInfo(0, "SELECT " & Pre & "Cod, " & Pre & "Titulo" & If(Extra = "", "", ", " & Extra) & " FROM " & Tabela & " WHERE del=0 ORDER BY " & Pre & "Titulo", Pre & "Cod", Pre & "Titulo", Extra, Tabela)
-        fListar.Show()
-    End Sub
-
-    'A fresh database with three CDs (two with a genre) and their list
-    Sub Cds()
-        BaseDadosNova()
-        Dim Cd As String = "INSERT INTO CDS (cd_Cod, cd_Titulo, cd_Artista, cd_Ano, cd_Preco) VALUES ('"
-        Valor("INSERT INTO Aux_Generos (gen_Cod, gen_Tipo, gen_Desc) VALUES ('" & Rock & "', 2, 'Rock')")
-        Valor("INSERT INTO Aux_Generos (gen_Cod, gen_Tipo, gen_Desc) VALUES ('" & Jazz & "', 2, 'Jazz')")
-        Valor(Cd & Kind & "', 'Kind of Blue', 'Miles Davis', 1959, 12.5)")
-        Valor(Cd & Abbey & "', 'Abbey Road', 'The Beatles', 1969, 10.25)")
-        Valor(Cd & Guid.NewGuid.ToString & "', 'Blue Train', 'John Coltrane', 1957, 9)")
-        Valor("INSERT INTO GeneroCD (gCd_CD, gCd_Genero) VALUES ('" & Kind & "', '" & Jazz & "')")
-        Valor("INSERT INTO GeneroCD (gCd_CD, gCd_Genero) VALUES ('" & Abbey & "', '" & Rock & "')")
-        Listar("C", "CDS", "cd_", "cd_Ano")
-    End Sub
-    Public ReadOnly Rock As String = Guid.NewGuid.ToString, Jazz As String = Guid.NewGuid.ToString
-    Public ReadOnly Kind As String = Guid.NewGuid.ToString, Abbey As String = Guid.NewGuid.ToString
-
-    Function Itens(ByVal l As ListBox) As String
-        Itens = ""
-        For Each i As Object In l.Items
-            Itens &= i.ToString & ";"
-        Next
-    End Function
-
-End Module
-
 ' The list form (F_Listar), the article tree (F_Listas) and the sort (F_Ordenacoes), driven
 ' through their toolbars as the menus open them.
 Public Class ListasTests
@@ -130,8 +34,8 @@ Public Class ListasTests
     Public Sub ArvorePorGeneroContaSomaEmprestaEDevolve()
         NaUI(Sub()
                  Cds()
-                 Dim a As New F_Listas
-                 a.Show()
+                 Principal.mnu_Artigos.PerformClick()
+                 Dim a As F_Listas = Aberto(Of F_Listas)()
                  a.cmb_Tipos.SelectedIndex = 1
                  Assert.Equal(3, a.trv_Main.Nodes.Count)
                  Assert.Equal("Abbey Road", a.trv_Main.Nodes(0).Nodes(0).Text)

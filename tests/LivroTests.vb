@@ -1,59 +1,10 @@
-Imports System.Reflection
-
-' F_Livros as the book list (F_Listar, type "B") opens it, driven through the toolbars:
+' F_Livros as Menu > Livros opens it, driven through the toolbars:
 ' F_Listar Pesquisar 0, Novo 3, Detalhe 6; F_Livros Gravar 1, OK 3; F_Auxiliar Novo 0, Gravar 1.
 Public Class LivroTests
 
-    Private Shared Sub Botao(ByVal t As ToolBar, ByVal i As Integer)
-        GetType(ToolBar).GetMethod("OnButtonClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(t, New Object() {New ToolBarButtonClickEventArgs(t.Buttons(i))})
-    End Sub
-
-    Private Shared Sub Clicar(ByVal c As Control)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
-    End Sub
-
-    Private Shared Sub Premir(ByVal c As Control)
-        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
-    End Sub
-
-    'Opens the picker (modal F_Auxiliar) with the button and leaves the names chosen: all are
-    'taken back, then an existing entry is moved across and another added through its Novo
-    Private Shared Sub Escolher(ByVal Botao As PictureBox, ByVal ParamArray Nomes() As String)
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               For Each a As F_Auxiliar In Application.OpenForms.OfType(Of F_Auxiliar)().ToList
-                                   t.Stop()
-                                   Premir(a.bt_UnSelAll)
-                                   For Each n As String In Nomes
-                                       a.lst_Dispon.SelectedIndex = a.lst_Dispon.FindStringExact(n)
-                                       If a.lst_Dispon.SelectedIndex > -1 Then
-                                           Premir(a.bt_SelOne)
-                                       Else
-                                           LivroTests.Botao(a.ToolBar, 0)
-                                           a.txb_Novo.Text = n
-                                           LivroTests.Botao(a.ToolBar, 1)
-                                       End If
-                                   Next
-                                   a.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Clicar(Botao)
-        t.Dispose()
-    End Sub
-
-    Private Shared Function Lista() As String
-        Lista = ""
-        For Each i As Object In fListar.lst_Main.Items
-            Lista &= i.ToString & ";"
-        Next
-    End Function
-
     Private Shared Sub ListaDeLivros()
         BaseDadosNova()
-        fListar = New F_Listar
-        fListar.TipoInfo = "B"
-        fListar.Show()
+        Principal.mnu_Livros.PerformClick()
     End Sub
 
     <Fact>
@@ -65,15 +16,15 @@ Public Class LivroTests
                  f.txb_Titulo.Text = "Levantado do Chão"
                  Escolher(f.bt_Autor, "Saramago", "Pessoa")
                  Escolher(f.bt_Genero, "Romance")
-                 Clicar(f.bt_Inserir)
+                 Tocar(f.bt_Inserir)
                  f.txb_Inserir.Text = "Caminho"
-                 Clicar(f.pic_Gravar)
+                 Tocar(f.pic_Gravar)
                  f.txb_ISBN.Text = "972-21-0001"
                  f.txb_Coleccao.Text = "Obras"
                  f.chk_Data.Checked = True
                  Botao(f.ToolBar, 1)
                  f.Close()
-                 Assert.Equal("Levantado do Chão (-);", Lista())
+                 Assert.Equal("Levantado do Chão (-);", Itens(fListar.lst_Main))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Livros INNER JOIN Aux_EditLiv ON liv_Editora = AuxEdLiv_Cod WHERE AuxEdLiv_Desc='Caminho' AND liv_Coleccao='Obras' AND Livros.ins=1"))
                  Assert.Equal(2L, Valor("SELECT COUNT(1) FROM AutorLiv INNER JOIN Livros ON aLiv_Livro = liv_Cod WHERE AutorLiv.del=0 AND liv_ISBN='972-21-0001'"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM GeneroLiv INNER JOIN Aux_Generos ON gLiv_Genero = gen_Cod WHERE gen_Tipo=3 AND gen_Desc='Romance'"))
@@ -85,14 +36,14 @@ Public Class LivroTests
                  Assert.Equal("Romance", f.txb_Genero.Text)
                  Assert.Equal("Caminho", f.cmb_Editora.Text)
                  Assert.Equal("972-21-0001", f.txb_ISBN.Text)
-                 Assert.False(CType(GetType(F_Livros).GetField("_dtp_Data", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), Control).Enabled)
+                 Assert.False(CType(Campo(f, "_dtp_Data").GetValue(f), Control).Enabled)
                  Assert.False(f.bt_Gravar.Visible)
                  f.txb_Ano.Text = "1980"
                  Escolher(f.bt_Autor, "Saramago")
                  Assert.True(f.bt_Gravar.Visible)
                  Botao(f.ToolBar, 1)
                  f.Close()
-                 Assert.Equal("Levantado do Chão (1980);", Lista())
+                 Assert.Equal("Levantado do Chão (1980);", Itens(fListar.lst_Main))
                  Assert.Equal(0, fListar.lst_Main.SelectedIndex)
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Livros WHERE liv_Ano=1980 AND upd=1"))
                  Assert.Equal("Saramago", Valor("SELECT AuxAut_Nome FROM AutorLiv INNER JOIN Aux_Autores ON aLiv_Autor = AuxAut_Cod WHERE AutorLiv.del=0"))
@@ -129,7 +80,7 @@ Public Class LivroTests
                      If Pesquisa(1) <> "" Then Escolher(f.bt_Autor, Pesquisa(1))
                      Botao(f.ToolBar, 3)
                      Assert.False(f.Visible)
-                     Assert.Equal(Pesquisa(2), Lista())
+                     Assert.Equal(Pesquisa(2), Itens(fListar.lst_Main))
                  Next
                  'nothing found: Yes stays in the search, No closes it and leaves the list
                  Botao(fListar.ToolBar, 0)
@@ -142,7 +93,7 @@ Public Class LivroTests
                  Botao(f.ToolBar, 3)
                  Assert.Equal(2, Mensagens.Count)
                  Assert.False(f.Visible)
-                 Assert.Equal("Ensaio (-);", Lista())
+                 Assert.Equal("Ensaio (-);", Itens(fListar.lst_Main))
              End Sub)
     End Sub
 

@@ -1,19 +1,20 @@
-Imports System.Linq
-Imports System.Reflection
 Imports Mono.Data.Sqlite
 Imports SqliteStandIn
 
-' Synchronisation with the office database: each job of F_Sincronizacao run through F_Sync as
-' the user starts it, against an office database made from stubs/BDEscritorio.sql in a temporary
-' folder; then the conflict rule of Sincronizar and the connection errors.
+' Synchronisation with the office database: each job of F_Sincronizacao (Diversos > Sincronizar)
+' run through F_Sync as the user starts it, against an office database made from
+' stubs/BDEscritorio.sql in a temporary folder; then the conflict rule of Sincronizar and the
+' connection errors.
 Public Class SyncTests
 
     Private Shared Escritorio As String
 
     'A fresh handheld holding a DVD, a CD with a track, a book, a loan and a shopping entry, as
-    'the forms leave them (ins=1), and a new empty office database
+    'the forms leave them (ins=1), the office server as Testar saves it, and a new empty office
+    'database
     Private Shared Sub Preparar()
         BaseDadosNova()
+        Valor("UPDATE App_Config SET AppCon_ServidorPC = 'localhost'")
         QuerieDB = Nothing
         SqliteBase.PastaServidor = IO.Path.Combine(IO.Path.GetTempPath, "MobileTecaSync" & Process.GetCurrentProcess.Id)
         IO.Directory.CreateDirectory(SqliteBase.PastaServidor)
@@ -39,25 +40,29 @@ Public Class SyncTests
         End Using
     End Function
 
-    'The settings form with the office server as Testar saved it
-    Private Shared Function Abrir() As F_Sincronizacao
-        Abrir = New F_Sincronizacao
-        Abrir.Show()
-        Abrir.txb_Servidor.Text = "localhost"
-        Abrir.txb_BaseDados.Text = "Q_MOBILETECA_BDSQL"
-    End Function
+    'Diversos > Sincronizar, with Accao on the form it opens (closed after it, if still open)
+    Private Shared Sub Sincronizar(ByVal Accao As Action(Of F_Sincronizacao))
+        Quando(Of F_Sincronizacao)(Sub(f)
+                                       Accao(f)
+                                       If Not f.IsDisposed Then f.Close()
+                                   End Sub)
+        Principal.mnu_Sincronizar.PerformClick()
+    End Sub
 
-    'A click on one of the form's action pictures or labels, with its confirmations answered Yes
-    Private Shared Sub Correr(ByVal Accao As Control)
+    'Diversos > Sincronizar, the priority chosen and an action clicked, its confirmations answered Yes
+    Private Shared Sub Correr(ByVal Accao As Func(Of F_Sincronizacao, Control), Optional ByVal Sentido As Integer = 0)
         Responder(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Accao, New Object() {EventArgs.Empty})
+        Sincronizar(Sub(f)
+                        f.cmb_Sentido.SelectedIndex = Sentido
+                        Tocar(Accao(f))
+                    End Sub)
     End Sub
 
     <Fact>
     Public Sub EnviarPoeNoPCOsRegistosDoPocket()
         NaUI(Sub()
                  Preparar()
-                 Correr(Abrir().pic_Enviar)
+                 Correr(Function(f) f.pic_Enviar)
                  Assert.Equal("Aniki-Bóbó", PC("SELECT dvd_Titulo FROM DVDS WHERE dvd_Data = '2008-06-01 00:00:00' AND hex(dvd_Foto) = 'FFD8'"))
                  Assert.Equal(6L, PC("SELECT (SELECT COUNT(1) FROM CDS) + (SELECT COUNT(1) FROM Musicas) + (SELECT COUNT(1) FROM Livros) + (SELECT COUNT(1) FROM Emprestimos) + (SELECT COUNT(1) FROM ListaCompras) + (SELECT COUNT(1) FROM Actualizacoes)"))
                  Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS WHERE ins + upd + del > 0"))
@@ -70,17 +75,15 @@ Public Class SyncTests
     Public Sub LimparPocketDuasVezesSincronizarEReceberTrazemDeVoltaOsRegistos()
         NaUI(Sub()
                  Preparar()
-                 Correr(Abrir().pic_Enviar)
+                 Correr(Function(f) f.pic_Enviar)
                  For Vez As Integer = 1 To 2
-                     Correr(Abrir().pic_ApagarPPC)
+                     Correr(Function(f) f.pic_ApagarPPC)
                      Assert.Equal(3, Mensagens.Count)
                      Assert.Equal("0 1 7", Valor("SELECT (SELECT COUNT(1) FROM DVDS) || ' ' || (SELECT COUNT(1) FROM Actualizacoes) || ' ' || (SELECT COUNT(1) FROM Aux_Regioes)"))
                  Next
-                 Dim f As F_Sincronizacao = Abrir()
-                 f.cmb_Sentido.SelectedIndex = 1
-                 Correr(f.pic_Sync)
+                 Correr(Function(f) f.pic_Sync, 1)
                  Assert.Equal(2, Mensagens.Count)
-                 Correr(Abrir().pic_Receber)
+                 Correr(Function(f) f.pic_Receber)
                  Assert.Equal("Barco Negro", Valor("SELECT mus_Nome FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Emprestimos INNER JOIN DVDS ON emp_CodDVD = dvd_Cod WHERE dvd_Foto IS NOT NULL"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Actualizacoes"))
@@ -92,9 +95,9 @@ Public Class SyncTests
     Public Sub LimparPCDuasVezesDeixaSoOsRegistosDeOrigem()
         NaUI(Sub()
                  Preparar()
-                 Correr(Abrir().pic_Enviar)
+                 Correr(Function(f) f.pic_Enviar)
                  For Vez As Integer = 1 To 2
-                     Correr(Abrir().pic_ApagarPC)
+                     Correr(Function(f) f.pic_ApagarPC)
                      Assert.Equal(3, Mensagens.Count)
                      Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
                      Assert.Equal(1L, PC("SELECT COUNT(1) FROM Actualizacoes"))
@@ -107,7 +110,7 @@ Public Class SyncTests
     Public Sub SincronizarJuntaOsDoisLadosEOEscolhidoGanhaOConflito()
         NaUI(Sub()
                  Preparar()
-                 Correr(Abrir().pic_Enviar)
+                 Correr(Function(f) f.pic_Enviar)
                  'the office program writes its keys in upper case
                  PC("UPDATE DVDS SET dvd_Cod = upper(dvd_Cod)")
                  For Sentido As Integer = 0 To 1
@@ -116,9 +119,7 @@ Public Class SyncTests
                      Valor("INSERT INTO Musicas (mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Faixa " & Sentido & "', 'Amália', 1)")
                      PC("UPDATE DVDS SET dvd_Titulo = 'PC', upd = 1")
                      PC("UPDATE Livros SET del = 1")
-                     Dim f As F_Sincronizacao = Abrir()
-                     f.cmb_Sentido.SelectedIndex = Sentido
-                     Correr(f.pic_Sync)
+                     Correr(Function(f) f.pic_Sync, Sentido)
                      Assert.Equal(If(Sentido = 0, "PC", "Pocket"), Valor("SELECT dvd_Titulo FROM DVDS"))
                      Assert.Equal(Valor("SELECT dvd_Titulo FROM DVDS"), PC("SELECT dvd_Titulo FROM DVDS"))
                      Assert.Equal(2L + Sentido, PC("SELECT COUNT(1) FROM Musicas"))
@@ -134,17 +135,19 @@ Public Class SyncTests
                  Preparar()
                  Dim Relogio As New Windows.Forms.Timer With {.Interval = 1}
                  AddHandler Relogio.Tick, Sub()
-                                              Dim s As F_Sync = Application.OpenForms.OfType(Of F_Sync).FirstOrDefault
-                                              If s IsNot Nothing Then
-                                                  Relogio.Stop()
-                                                  s.bt_Cancelar.PerformClick()
-                                              End If
+                                              If Aberto(Of F_Sync)() Is Nothing Then Exit Sub
+                                              Relogio.Stop()
+                                              Aberto(Of F_Sync)().bt_Cancelar.PerformClick()
                                           End Sub
                  Relogio.Start()
-                 Dim f As F_Sincronizacao = Abrir()
-                 Correr(f.pic_Enviar)
+                 Dim Fechado As Boolean = True
+                 Responder(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+                 Sincronizar(Sub(f)
+                                 Tocar(f.pic_Enviar)
+                                 Fechado = f.IsDisposed
+                             End Sub)
                  Relogio.Dispose()
-                 Assert.False(f.IsDisposed)
+                 Assert.False(Fechado)
                  Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
                  Assert.Equal(0L, PC("SELECT COUNT(1) FROM LastSync"))
                  Assert.Equal(True, Valor("SELECT ins FROM DVDS"))
@@ -155,24 +158,25 @@ Public Class SyncTests
     Public Sub TestarRecusaOutroServidorEBaseQueNaoExisteEGuardaABoa()
         NaUI(Sub()
                  Preparar()
-                 Dim f As F_Sincronizacao = Abrir()
-                 f.txb_Servidor.Text = "outro-servidor"
+                 Dim Nulo As Boolean, Servidor As String = ""
                  Responder()
-                 f.bt_Connect.PerformClick()
+                 Sincronizar(Sub(f)
+                                 f.txb_Servidor.Text = "outro-servidor"
+                                 f.bt_Connect.PerformClick()
+                                 f.txb_Servidor.Text = Environment.MachineName
+                                 f.txb_BaseDados.Text = "Nao_Existe"
+                                 f.bt_Connect.PerformClick()
+                                 Nulo = QuerieDB Is Nothing
+                                 f.txb_BaseDados.Text = "Q_MOBILETECA_BDSQL"
+                                 f.bt_Connect.PerformClick()
+                             End Sub)
                  Assert.Contains(vbNewLine & "17 - ", Mensagens(0))
-                 f.txb_Servidor.Text = Environment.MachineName
-                 f.txb_BaseDados.Text = "Nao_Existe"
-                 f.bt_Connect.PerformClick()
                  Assert.Contains(vbNewLine & "4060 - ", Mensagens(1))
-                 Assert.Null(QuerieDB)
-                 f.txb_BaseDados.Text = "Q_MOBILETECA_BDSQL"
-                 f.bt_Connect.PerformClick()
+                 Assert.True(Nulo)
                  Assert.Equal(3, Mensagens.Count)
                  Assert.Equal(Environment.MachineName, Valor("SELECT AppCon_ServidorPC FROM App_Config"))
-                 f.Dispose()
-                 f = New F_Sincronizacao
-                 f.Show()
-                 Assert.Equal(Environment.MachineName, f.txb_Servidor.Text)
+                 Sincronizar(Sub(f) Servidor = f.txb_Servidor.Text)
+                 Assert.Equal(Environment.MachineName, Servidor)
              End Sub)
     End Sub
 
