@@ -142,10 +142,10 @@ Public Class F_Sync
     End Function
     Private Function Cancelar() As Boolean
         Try
-            If Not IsNothing(SqlTrans.Connection) Then
+            If Not IsNothing(SqlTrans?.Connection) Then
                 SqlTrans.Rollback()
             End If
-            If Not IsNothing(SqlCeTrans.Connection) Then
+            If Not IsNothing(SqlCeTrans?.Connection) Then
                 SqlCeTrans.Rollback()
             End If
             Cancelar = True
@@ -159,13 +159,13 @@ Public Class F_Sync
             ShowWaitCursor(False)
             MsgBox(Err.Number & " - " & Err.Description, MsgBoxStyle.Critical)
         Finally
-            If Not IsNothing(SqlTrans.Connection) Then
+            If Not IsNothing(SqlTrans?.Connection) Then
                 SqlTrans.Dispose()
             End If
-            If Not IsNothing(SqlCeTrans.Connection) Then
+            If Not IsNothing(SqlCeTrans?.Connection) Then
                 SqlCeTrans.Dispose()
             End If
-            QuerieDB.Close()
+            QuerieDB?.Close()
             QuerieDBCE.Close()
         End Try
     End Function

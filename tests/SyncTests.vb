@@ -129,29 +129,34 @@ Public Class SyncTests
              End Sub)
     End Sub
 
+    'Cancel, answered Yes, during Enviar, Limpar PPC or Limpar PC: no error box, the form stays
+    'open and neither side changes
     <Fact>
-    Public Sub CancelarDuranteOEnvioNaoMudaNada()
-        NaUI(Sub()
-                 Preparar()
-                 Dim Relogio As New Windows.Forms.Timer With {.Interval = 1}
-                 AddHandler Relogio.Tick, Sub()
-                                              If Aberto(Of F_Sync)() Is Nothing Then Exit Sub
-                                              Relogio.Stop()
-                                              Aberto(Of F_Sync)().bt_Cancelar.PerformClick()
-                                          End Sub
-                 Relogio.Start()
-                 Dim Fechado As Boolean = True
-                 Responder(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
-                 Sincronizar(Sub(f)
-                                 Tocar(f.pic_Enviar)
-                                 Fechado = f.IsDisposed
-                             End Sub)
-                 Relogio.Dispose()
-                 Assert.False(Fechado)
-                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
-                 Assert.Equal(0L, PC("SELECT COUNT(1) FROM LastSync"))
-                 Assert.Equal(True, Valor("SELECT ins FROM DVDS"))
-             End Sub)
+    Public Sub CancelarDuranteOEnvioOuALimpezaNaoMudaNada()
+        For Each Accao As Func(Of F_Sincronizacao, Control) In New Func(Of F_Sincronizacao, Control)() {Function(f) f.pic_Enviar, Function(f) f.pic_ApagarPPC, Function(f) f.pic_ApagarPC}
+            NaUI(Sub()
+                     Preparar()
+                     Dim Relogio As New Windows.Forms.Timer With {.Interval = 1}
+                     AddHandler Relogio.Tick, Sub()
+                                                  If Aberto(Of F_Sync)() Is Nothing Then Exit Sub
+                                                  Relogio.Stop()
+                                                  Aberto(Of F_Sync)().bt_Cancelar.PerformClick()
+                                              End Sub
+                     Relogio.Start()
+                     Dim Fechado As Boolean = True
+                     Responder(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
+                     Sincronizar(Sub(f)
+                                     Tocar(Accao(f))
+                                     Fechado = f.IsDisposed
+                                 End Sub)
+                     Relogio.Dispose()
+                     Assert.False(Fechado)
+                     Assert.Equal(3, Mensagens.Count)
+                     Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
+                     Assert.Equal(0L, PC("SELECT COUNT(1) FROM LastSync"))
+                     Assert.Equal(True, Valor("SELECT ins FROM DVDS"))
+                 End Sub)
+        Next
     End Sub
 
     <Fact>
