@@ -36,7 +36,9 @@ Public Class F_Listar
         If Disparou Then
             e.Cancel = True
         Else
-
+            'the close box hides the list, as the device's (X) does; the menu shows it again
+            e.Cancel = True
+            Me.Hide()
         End If
 
     End Sub

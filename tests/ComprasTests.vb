@@ -67,6 +67,8 @@ Public Class ComprasTests
         NaUI(Sub()
                  Cds()
                  Compra(Guid.NewGuid.ToString, 2, "Nevermind")
+                 'the list's close box hides it; the next list item shows it again
+                 fListar.Close()
                  Principal.mnu_Compras.PerformClick()
                  Responder(MsgBoxResult.Yes)
                  Botao(fListar.ToolBar, 9)
