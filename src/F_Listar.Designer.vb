@@ -131,7 +131,7 @@ Partial Class F_Listar
         '
         'F_Listar
         '
-        Me.ClientSize = New System.Drawing.Size(234, 272)
+        Me.ClientSize = New System.Drawing.Size(240, 272)
         Me.Controls.Add(Me.chk_Todos)
         Me.Controls.Add(Me.txb_Procura)
         Me.Controls.Add(Me.lst_Main)

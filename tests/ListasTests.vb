@@ -9,6 +9,8 @@ Public Class ListasTests
                  fListar.txb_Procura.Text = "ki"
                  Tocar(fListar.txb_Procura, "OnKeyUp", New KeyEventArgs(Keys.I))
                  Assert.Equal("Kind of Blue (1959)", fListar.lst_Main.SelectedItem.ToString)
+                 'the place and count, e.g. 2/3, show whole at the list's right edge
+                 Assert.InRange(fListar.lbl_Total.Right, 0, fListar.ClientSize.Width)
                  fListar.lst_Main.SelectedIndex = -1
                  Responder()
                  Botao(fListar.ToolBar, 4)
