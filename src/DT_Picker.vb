@@ -109,7 +109,7 @@ Module DT_Picker
         Public MilliSecond As UInt16
 
         Public Function ToDBString() As String
-            Return String.Format("{0:D4}-{1:D2}-{2:D2} {3:D2}:{4:D2}:{5:D2}.{6:D3}", Year.ToString, Month.ToString, Day.ToString, Hour.ToString, Minute.ToString, Second.ToString, MilliSecond.ToString)
+            Return String.Format("{0:D4}-{1:D2}-{2:D2} {3:D2}:{4:D2}:{5:D2}.{6:D3}", Year, Month, Day, Hour, Minute, Second, MilliSecond)
         End Function
         ''' <summary>
         ''' Day-first order is used only when the short date pattern is exactly dd, separator, MM,
@@ -165,7 +165,7 @@ Private Function FindWindow(ByVal lpClassName As Char(), ByVal lpWindowName As C
     ''' </summary>
     Public Function SetDTP_Format(ByVal DTPr_hWnd As IntPtr, ByVal strFormat As String) As Boolean
         Try
-            SendMessageSTR(DTPr_hWnd, DTM_SETFORMATW, 0, CType(strFormat, Char()))
+            SendMessageSTR(DTPr_hWnd, DTM_SETFORMATW, 0, CType(strFormat & vbNullChar, Char()))
             Return True
         Catch ex As Exception
             Return False
@@ -258,7 +258,7 @@ Private Function FindWindow(ByVal lpClassName As Char(), ByVal lpWindowName As C
             End If
             ' DTS_SHORTDATEFORMAT is 0 and adds nothing. DTS_SHOWNONE adds the checkbox that lets
             ' the picker hold no date, which getDTP_Time reports as "".
-            NewHandle = CreateWindowEx(0, DATETIMEPICK_CLASS.ToCharArray, "".ToCharArray, WS_VISIBLE Or WS_CHILD Or WS_BORDER Or DTS_SHORTDATEFORMAT Or DTS_SHOWNONE, 0, 0, cWidth, cHeight, NewParent, 0, 0, Nothing)
+            NewHandle = CreateWindowEx(0, (DATETIMEPICK_CLASS & vbNullChar).ToCharArray, vbNullChar.ToCharArray, WS_VISIBLE Or WS_CHILD Or WS_BORDER Or DTS_SHORTDATEFORMAT Or DTS_SHOWNONE, 0, 0, cWidth, cHeight, NewParent, 0, 0, Nothing)
             If IntPtr.Zero.Equals(NewHandle) Then
                 MsgBox("Can't create DTPicker. " & "returned is: " & Marshal.GetLastWin32Error, MsgBoxStyle.Critical, "WinAPI Error")
                 Load_DTPicker = IntPtr.Zero
