@@ -7,6 +7,8 @@ Partial Public Class F_MenuPrincipal
     ''' </summary>
     Private FechaForm As Boolean = False
     Private JaMostrou As Boolean = False
+    'fListar holds only the overdue loans offered at start-up, so the loans menu loads them all
+    Private SoAtrasados As Boolean = False
 
     Public Sub New()
         MyBase.New()
@@ -188,8 +190,8 @@ SairTry:
                         ' row is scheduled.
                         LoadImagem(pic_Fundo, "inicial.jpg", True, "")
                     Finally
-                        read.Close()
-                        f.Close()
+                        If read IsNot Nothing Then read.Close()
+                        If f IsNot Nothing Then f.Close()
                         If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                     End Try
                 Else
@@ -271,6 +273,7 @@ SairTry:
                         fListar.TipoInfo = "E"
                         fListar.CarregarInfo(0, "SELECT emp_Cod, emp_Titulo, emp_Data FROM Emprestimos WHERE del=0 AND emp_Devolucao <'" & Format(Today, "MM-dd-yyyy") & "' ORDER BY emp_Titulo", "emp_Cod", "emp_Titulo", "emp_Data", LoadResGlobal.GetString(AppIdioma & "_Emprestimos"))
                         fListar.chk_Todos.Visible = True
+                        SoAtrasados = True
                     End If
                     fListar.Show()
                 End If
@@ -365,8 +368,8 @@ SairTry:
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else
@@ -423,8 +426,8 @@ SairTry:
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else
@@ -479,8 +482,8 @@ SairTry:
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else
@@ -535,8 +538,8 @@ SairTry:
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else
@@ -554,9 +557,10 @@ SairTry:
             fListar = New F_Listar
             bExec = True
         Else
-            bExec = fListar.TipoInfo <> "E"
+            bExec = fListar.TipoInfo <> "E" OrElse SoAtrasados
         End If
         If bExec Then
+            SoAtrasados = False
             fListar.TipoInfo = "E"
             fListar.CarregarInfo(0, "SELECT emp_Cod, emp_Titulo, emp_Data FROM Emprestimos WHERE del=0 ORDER BY emp_Titulo", "emp_Cod", "emp_Titulo", "emp_Data", LoadResGlobal.GetString(AppIdioma & "_Emprestimos"))
         End If
@@ -591,8 +595,8 @@ SairTry:
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else
@@ -648,8 +652,8 @@ SairTry:
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else
@@ -745,8 +749,8 @@ SairTry:
                     MsgBox(CStr(Err.Number) & " - " & oEx.Message, MsgBoxStyle.Critical)
                     LoadImagem(pic_Fundo, "Final.gif", True, "")
                 Finally
-                    read.Close()
-                    f.Close()
+                    If read IsNot Nothing Then read.Close()
+                    If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
             Else

@@ -79,8 +79,9 @@ Public Class EmprestimosTests
                      Assert.Equal(i = 0, d.lbl_EmAtraso.Visible)
                      d.Dispose()
                  Next
-                 'the menu shows that list again; Tudo brings back every loan
+                 'the loans menu shows every loan, not that list again; Tudo keeps them all
                  m.mnu_Emprestimos.PerformClick()
+                 Assert.Equal(3, fListar.lst_Main.Items.Count)
                  Tocar(fListar.chk_Todos, "OnClick")
                  Assert.Equal(3, fListar.lst_Main.Items.Count)
                  m.mnu_Sair.PerformClick()
