@@ -145,7 +145,7 @@ Partial Public Class F_CD
             ElseIf Tabs.SelectedIndex = 2 Then
                 If Dt_Main.Rows(RegNum).Item("cd_Foto") IsNot System.DBNull.Value Then
                     ' The photo bytes are written to a file in the application folder, and the
-                    ' Bitmap is loaded from that file. The Finally block always deletes the file.
+                    ' Bitmap is copied from that file. The Finally block always deletes the file.
                     Try
                         mFileName = GetAppPath() & Dt_Main.Rows(RegNum).Item("cd_FileName").ToString
                         mFS = New FileStream(mFileName, FileMode.OpenOrCreate, FileAccess.Write)
@@ -155,7 +155,10 @@ Partial Public Class F_CD
                         mBW.Flush()
                         mBW.Close()
                         mFS.Close()
-                        Me.pic_Foto.Image = New Bitmap(mFileName)
+                        ' A copy of the loaded Bitmap is shown, so the file is free to delete.
+                        Using Foto As New Bitmap(mFileName)
+                            Me.pic_Foto.Image = New Bitmap(Foto)
+                        End Using
                         Me.pic_Foto.Invalidate()
                     Catch ex As Exception
                         MsgBox(Err.Number & " - " & ex.Message, MsgBoxStyle.Critical)

@@ -521,7 +521,7 @@ Partial Public Class F_CD
                 LoadImagem(pic_Foto, "ImagemVazia.jpg", True, "")
             Else
                 ' The photo blob is written to a file named by cd_FileName in the application
-                ' folder, loaded as a Bitmap from that path, and then deleted in Finally. The
+                ' folder, copied from a Bitmap of that path, and then deleted in Finally. The
                 ' file is deleted whether the load succeeded or not.
                 If Dt_Main.Rows(RegNum)("cd_Foto") IsNot DBNull.Value Then
                     Dim b As BinaryWriter
@@ -539,7 +539,9 @@ Partial Public Class F_CD
                         b.Close()
                         fs.Close()
 
-                        pic_Foto.Image = New Bitmap(tmpPath)
+                        Using Foto As New Bitmap(tmpPath)
+                            pic_Foto.Image = New Bitmap(Foto)
+                        End Using
                         pic_Foto.Invalidate()
                     Catch ex As Exception
                         MsgBox(Err.Number.ToString & " - " & ex.Message, MsgBoxStyle.Critical)
