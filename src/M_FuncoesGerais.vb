@@ -69,11 +69,12 @@ Module M_FuncoesGerais
                     RegKeySoftwareQuerie.SetKeyValue("MT v2.1", "2.1", "VersaoApp")
 
                     Try
-                        RegKeySoftwareQuerieApp.QueryValue(id.ToString, "PPC_ID", 255)
+                        RegKeySoftwareQuerieApp.QueryValue(sValor, "PPC_ID", 255)
                     Catch exc As Exception
                         RegKeySoftwareQuerie.SetKeyValue("MT v2.1", PocketGuid.NewGuid.ToString, "PPC_ID")
-                        RegKeySoftwareQuerieApp.QueryValue(id.ToString, "PPC_ID", 255)
+                        RegKeySoftwareQuerieApp.QueryValue(sValor, "PPC_ID", 255)
                     End Try
+                    Guid.TryParse(sValor.TrimEnd(Chr(0)), id)
                     PocketID = id
                     Try
                         RegKeySoftwareQuerieApp.QueryValue(sValor, "dd", 255)
