@@ -113,7 +113,7 @@ Partial Public Class F_CD
             ' The function returns 0 when rows were found and the form closed. It returns 1 when
             ' there are no criteria or the user answers No. It returns 2 when nothing matched and
             ' the user answers Yes, which restores the adapter to strAdp_Main. An exception caught
-            ' below leaves the default 0.
+            ' below returns 1.
             Pesquisar = 1
             Exit Function
         Else
@@ -155,8 +155,10 @@ Partial Public Class F_CD
 
             Catch mySQLExcp As SqlCeException
                 MsgBox(mySQLExcp.NativeError & "-" & mySQLExcp.Message, 16)
+                Pesquisar = 1
             Catch myEx As Exception
                 MsgBox(Err.Number & " - " & myEx.Message, 16)
+                Pesquisar = 1
             Finally
                 QuerieDBCE.Close()
 
@@ -230,6 +232,7 @@ Partial Public Class F_CD
 
             ModoNovo = True
             Call bt_Novo_Click(Nothing, Nothing)
+            Return True
 
         Catch myEx As Exception
             MsgBox(Err.Number & " - " & myEx.Message, 16)
@@ -522,6 +525,7 @@ Partial Public Class F_CD
             InfoAlt = True
         Finally
             ShowWaitCursor(False)
+            QuerieDBCE.Close()
         End Try
     End Function
 #End Region

@@ -3,6 +3,7 @@ Partial Class F_Final
 
     'Form overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then Timer1.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

@@ -160,6 +160,9 @@ Module M_Principal
             End If
         Catch ex As SqlCeException
             MsgBox(ex.Message & vbLf & vbLf & ex.Source, MsgBoxStyle.Critical)
+            'A half-built database is not kept: the next start creates it again
+            QuerieDBCE.Close()
+            System.IO.File.Delete(M_FuncoesGerais.GetAppPath() & "Q_MOBILETECA_BDSQLCE.sdf")
             Return False
         End Try
 
@@ -272,6 +275,7 @@ Module M_Principal
         Catch ex As Exception
             MsgBox(Err.Number & " - " & ex.Message, MsgBoxStyle.Critical)
             InfoDefault = False
+        Finally
             QuerieDBCE.Close()
         End Try
 
