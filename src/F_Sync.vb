@@ -408,7 +408,7 @@ Public Class F_Sync
                                     If DrLerPC(n).ToString.Trim = "" Then
                                         SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC(DrLerPC.GetName(n)))
                                     Else
-                                        SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPC(n).ToString, "'", ""), Chr(13) & Chr(10), " ")
+                                        SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = DrLerPC(n).ToString
                                     End If
                                 ElseIf InStr(UCase(DrLerPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                     SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPC(n))
@@ -476,7 +476,7 @@ Public Class F_Sync
                                     If DrLerPPC(n).ToString.Trim = "" Then
                                         SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                     Else
-                                        SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
+                                        SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = DrLerPPC(n).ToString
                                     End If
                                 ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                     SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -578,7 +578,7 @@ Public Class F_Sync
                                         If DrLerPC(n).ToString.Trim = "" Then
                                             SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC(DrLerPC.GetName(n)))
                                         Else
-                                            SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPC(n).ToString, "'", ""), Chr(13) & Chr(10), " ")
+                                            SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = DrLerPC(n).ToString
                                         End If
                                     ElseIf InStr(UCase(DrLerPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                         SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPC(n))
@@ -639,7 +639,7 @@ Public Class F_Sync
                                         If DrLerPPC(n).ToString.Trim = "" Then
                                             SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                         Else
-                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
+                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = DrLerPPC(n).ToString
                                         End If
                                     ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                         SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -724,7 +724,7 @@ Public Class F_Sync
                                         If DrLerPPC(n).ToString.Trim = "" Then
                                             SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                         Else
-                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
+                                            SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = DrLerPPC(n).ToString
                                         End If
                                     ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                         SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -779,7 +779,7 @@ Public Class F_Sync
                                         If DrLerPC(n).ToString.Trim = "" Then
                                             SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC(DrLerPC.GetName(n)))
                                         Else
-                                            SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPC(n).ToString, "'", ""), Chr(13) & Chr(10), " ")
+                                            SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = DrLerPC(n).ToString
                                         End If
                                     ElseIf InStr(UCase(DrLerPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                         SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPC(n))
@@ -1040,7 +1040,7 @@ Public Class F_Sync
                                 If DrLerPPC(n).ToString.Trim = "" Then
                                     SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC(DrLerPPC.GetName(n)))
                                 Else
-                                    SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPPC(n).ToString, "'", ""), Chr(13) & Chr(10), Chr(13))
+                                    SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), DrLerPPC.GetDataTypeName(n)).Value = DrLerPPC(n).ToString
                                 End If
                             ElseIf InStr(UCase(DrLerPPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                 SqlCPC.Parameters.Add("@" & DrLerPPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPPC(n))
@@ -1289,7 +1289,7 @@ Public Class F_Sync
                                 If DrLerPC(n).ToString.Trim = "" Then
                                     SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC(DrLerPC.GetName(n)))
                                 Else
-                                    SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = Replace(Replace(DrLerPC(n).ToString, "'", ""), Chr(13) & Chr(10), " ")
+                                    SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), DrLerPC.GetDataTypeName(n)).Value = DrLerPC(n).ToString
                                 End If
                             ElseIf InStr(UCase(DrLerPC.GetDataTypeName(n)), "DATE") <> 0 Then
                                 SqlCePocket.Parameters.Add("@" & DrLerPC.GetName(n), SqlDbType.DateTime).Value = CDate(DrLerPC(n))

@@ -8,6 +8,8 @@ Imports SqliteStandIn
 Public Class SyncTests
 
     Private Shared Escritorio As String
+    'The DVD's summary, kept as it is written on its way to the office and back
+    Private Const Sumario As String = "Porto d'outrora," & vbCrLf & "1942"
 
     'A fresh handheld holding a DVD, a CD with a track, a book, a loan and a shopping entry, as
     'the forms leave them (ins=1), the office server as Testar saves it, and a new empty office
@@ -22,7 +24,7 @@ Public Class SyncTests
         IO.File.Delete(Escritorio)
         PC(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/BDEscritorio.sql")))
         For Each Sql As String In New String() {
-            "INSERT INTO DVDS (dvd_Cod, dvd_Titulo, dvd_Sumario, dvd_Foto, dvd_Data, ins) VALUES ('dddddddd-0000-0000-0000-000000000001', 'Aniki-Bóbó', 'Porto,' || char(13, 10) || '1942', X'FFD8', '06-01-2008', 1)",
+            "INSERT INTO DVDS (dvd_Cod, dvd_Titulo, dvd_Sumario, dvd_Foto, dvd_Data, ins) VALUES ('dddddddd-0000-0000-0000-000000000001', 'Aniki-Bóbó', 'Porto d''outrora,' || char(13, 10) || '1942', X'FFD8', '06-01-2008', 1)",
             "INSERT INTO CDS (cd_Cod, cd_Titulo, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Fado', 1)",
             "INSERT INTO Musicas (mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Barco Negro', 'Amália', 1)",
             "INSERT INTO Livros (liv_Titulo, ins) VALUES ('Os Maias', 1)",
@@ -66,7 +68,7 @@ Public Class SyncTests
                  Assert.Equal("Aniki-Bóbó", PC("SELECT dvd_Titulo FROM DVDS WHERE dvd_Data = '2008-06-01 00:00:00' AND hex(dvd_Foto) = 'FFD8'"))
                  Assert.Equal(6L, PC("SELECT (SELECT COUNT(1) FROM CDS) + (SELECT COUNT(1) FROM Musicas) + (SELECT COUNT(1) FROM Livros) + (SELECT COUNT(1) FROM Emprestimos) + (SELECT COUNT(1) FROM ListaCompras) + (SELECT COUNT(1) FROM Actualizacoes)"))
                  Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS WHERE ins + upd + del > 0"))
-                 Assert.Equal("Porto," & vbCr & "1942", PC("SELECT dvd_Sumario FROM DVDS"))
+                 Assert.Equal(Sumario, PC("SELECT dvd_Sumario FROM DVDS"))
                  Assert.Equal(CalcularID, PC("SELECT PPC_ID FROM LastSync"))
              End Sub)
     End Sub
@@ -86,6 +88,7 @@ Public Class SyncTests
                  Correr(Function(f) f.pic_Receber)
                  Assert.Equal("Barco Negro", Valor("SELECT mus_Nome FROM Musicas INNER JOIN CDS ON mus_CD = cd_Cod"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Emprestimos INNER JOIN DVDS ON emp_CodDVD = dvd_Cod WHERE dvd_Foto IS NOT NULL"))
+                 Assert.Equal(Sumario, Valor("SELECT dvd_Sumario FROM DVDS"))
                  Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Actualizacoes"))
                  Assert.Equal(7L, Valor("SELECT COUNT(1) FROM Aux_Regioes"))
              End Sub)
@@ -113,19 +116,22 @@ Public Class SyncTests
                  Correr(Function(f) f.pic_Enviar)
                  'the office program writes its keys in upper case
                  PC("UPDATE DVDS SET dvd_Cod = upper(dvd_Cod)")
+                 'and a track it added, an apostrophe in its name, comes to the handheld
+                 PC("INSERT INTO Musicas (mus_Cod, mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000002', '44444444-0000-0000-0000-000000000001', 'Canção d''embalar', 'Zeca', 1)")
                  For Sentido As Integer = 0 To 1
                      'the DVD changed on both sides; a new CD track on the handheld; the book deleted on the office
-                     Valor("UPDATE DVDS SET dvd_Titulo = 'Pocket', upd = 1")
+                     Valor("UPDATE DVDS SET dvd_Titulo = 'Pocket''s', upd = 1")
                      Valor("INSERT INTO Musicas (mus_CD, mus_Nome, mus_Artista, ins) VALUES ('44444444-0000-0000-0000-000000000001', 'Faixa " & Sentido & "', 'Amália', 1)")
-                     PC("UPDATE DVDS SET dvd_Titulo = 'PC', upd = 1")
+                     PC("UPDATE DVDS SET dvd_Titulo = 'PC''s', upd = 1")
                      PC("UPDATE Livros SET del = 1")
                      Correr(Function(f) f.pic_Sync, Sentido)
-                     Assert.Equal(If(Sentido = 0, "PC", "Pocket"), Valor("SELECT dvd_Titulo FROM DVDS"))
+                     Assert.Equal(If(Sentido = 0, "PC's", "Pocket's"), Valor("SELECT dvd_Titulo FROM DVDS"))
                      Assert.Equal(Valor("SELECT dvd_Titulo FROM DVDS"), PC("SELECT dvd_Titulo FROM DVDS"))
-                     Assert.Equal(2L + Sentido, PC("SELECT COUNT(1) FROM Musicas"))
+                     Assert.Equal(3L + Sentido, PC("SELECT COUNT(1) FROM Musicas"))
                      Assert.Equal(0L, Valor("SELECT COUNT(1) FROM Livros"))
                      Assert.Equal(0L, PC("SELECT COUNT(1) FROM Livros"))
                  Next
+                 Assert.Equal("Canção d'embalar", Valor("SELECT mus_Nome FROM Musicas WHERE mus_Cod = '44444444-0000-0000-0000-000000000002'"))
              End Sub)
     End Sub
 
