@@ -859,8 +859,8 @@ Public Class F_Sync
             ReportErro("SqlException")
 
             Try
-                DrLerPPC.Close()
-                DrLerPC.Close()
+                DrLerPPC?.Close()
+                DrLerPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -879,8 +879,8 @@ Public Class F_Sync
             ReportErro("SqlCeException")
 
             Try
-                DrLerPPC.Close()
-                DrLerPC.Close()
+                DrLerPPC?.Close()
+                DrLerPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -899,8 +899,8 @@ Public Class F_Sync
             ReportErro("Exception")
 
             Try
-                DrLerPPC.Close()
-                DrLerPC.Close()
+                DrLerPPC?.Close()
+                DrLerPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -1121,7 +1121,7 @@ Public Class F_Sync
             ReportErro("SqlException")
 
             Try
-                DrLerPPC.Close()
+                DrLerPPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -1140,7 +1140,7 @@ Public Class F_Sync
             ReportErro("SqlCeException")
 
             Try
-                DrLerPPC.Close()
+                DrLerPPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -1159,7 +1159,7 @@ Public Class F_Sync
             ReportErro("Exception")
 
             Try
-                DrLerPPC.Close()
+                DrLerPPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -1369,7 +1369,7 @@ Public Class F_Sync
             ReportErro("SqlException")
 
             Try
-                DrLerPC.Close()
+                DrLerPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -1388,7 +1388,7 @@ Public Class F_Sync
             ReportErro("SqlCeException")
 
             Try
-                DrLerPC.Close()
+                DrLerPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If
@@ -1407,7 +1407,7 @@ Public Class F_Sync
             ReportErro("Exception")
 
             Try
-                DrLerPC.Close()
+                DrLerPC?.Close()
                 If Not IsNothing((SqlTrans.Connection)) Then
                     SqlTrans.Rollback()
                 End If

@@ -132,6 +132,12 @@ Public Class SyncTests
                      Assert.Equal(0L, PC("SELECT COUNT(1) FROM Livros"))
                  Next
                  Assert.Equal("Canção d'embalar", Valor("SELECT mus_Nome FROM Musicas WHERE mus_Cod = '44444444-0000-0000-0000-000000000002'"))
+                 'an office database without LastSync: Sincronizar, Enviar and Receber show its error
+                 PC("ALTER TABLE LastSync RENAME TO Antiga")
+                 For Each Accao As Func(Of F_Sincronizacao, Control) In New Func(Of F_Sincronizacao, Control)() {Function(f) f.pic_Sync, Function(f) f.pic_Enviar, Function(f) f.pic_Receber}
+                     Correr(Accao)
+                     Assert.Contains("no such table: LastSync", Mensagens.Last)
+                 Next
              End Sub)
     End Sub
 
