@@ -221,6 +221,7 @@ Public Class F_Sync
             mySqlConnection.Close()
             Return myDataSet
         Catch erro As Exception
+            mySqlConnection?.Close()
             MsgBox(erro.Message, MsgBoxStyle.Critical)
             Return Nothing
         End Try
@@ -267,6 +268,7 @@ Public Class F_Sync
         DsDadosPocket = FillDataSetPPC()
 
         Try
+            If IsNothing(DsDadosCliente) Or IsNothing(DsDadosPocket) Then Exit Function
 
             Me.lbl_State.Text = LoadResLocal.GetString(AppIdioma & "_Iniciar")
             Me.lbl_State.Refresh()
@@ -281,9 +283,11 @@ Public Class F_Sync
             Catch erroConn As SqlClient.SqlException
                 ShowWaitCursor(False)
                 MsgBox(LoadResLocal.GetString(AppIdioma & "_ErroConn") & vbCrLf & vbCrLf & erroConn.Number & " - " & erroConn.Message, MsgBoxStyle.Critical)
+                Exit Function
             Catch
                 ShowWaitCursor(False)
                 MsgBox(Err.Number & " - " & Err.Description, MsgBoxStyle.Exclamation)
+                Exit Function
             End Try
 
             ShowWaitCursor(True)
@@ -527,7 +531,7 @@ Public Class F_Sync
             For r = 0 To UBound(ArrTabelas)
                 If M_Principal.SyncOrder = 0 Then
                     If ArrTabelas(r, 0) = "Actualizacoes" Then
-                        i = DsDadosCliente.Tables(ArrTabelas(r, 0)).Rows(0)
+                        If DsDadosCliente.Tables(ArrTabelas(r, 0)).Rows.Count > 0 Then i = DsDadosCliente.Tables(ArrTabelas(r, 0)).Rows(0)
                         If Not IsNothing(i) Then
                             strInTo = " SET "
                             SqlCePocket.Parameters.Clear()
@@ -671,7 +675,7 @@ Public Class F_Sync
 
                     'Da Tabela Actualizações
                     If ArrTabelas(r, 0) = "Actualizacoes" Then
-                        j = DsDadosPocket.Tables(ArrTabelas(r, 0)).Rows(0)
+                        If DsDadosPocket.Tables(ArrTabelas(r, 0)).Rows.Count > 0 Then j = DsDadosPocket.Tables(ArrTabelas(r, 0)).Rows(0)
                         If Not IsNothing(j) Then
                             strInTo = " SET "
                             SqlCPC.Parameters.Clear()
