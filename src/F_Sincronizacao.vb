@@ -17,8 +17,8 @@ Public Class F_Sincronizacao
    ''' </summary>
    Private BDConnect As Boolean
    ''' <summary>
-   ''' When False, a successful connection test shows no message. Nothing in this class sets it back
-   ''' to True, so after one action has connected on its own, later manual tests stay silent too.
+   ''' When False, a successful connection test shows no message. bt_Connect_Click sets it back to
+   ''' True once it has tried to connect, so a later manual test shows its message again.
    ''' </summary>
    Dim showMSG As Boolean = True
 
@@ -59,6 +59,7 @@ Public Class F_Sincronizacao
          Dim oSqlComm As SqlCeCommand
          Try
             ShowWaitCursor(True)
+            QuerieDB?.Close()
             QuerieDB = New SqlClient.SqlConnection( _
             "data source=" & txb_Servidor.Text.Trim & "; " & _
             "user id= " & EncDec("ENCODED_DB_USER", -1) & "; password= " & EncDec("ENCODED_DB_PASSWORD", -1) & "; " & _
@@ -105,13 +106,16 @@ Public Class F_Sincronizacao
          Catch Exp As SqlServerCE.SqlCeException
             BDConnect = False
             MsgBox(Exp.NativeError & " - " & Exp.Message, MsgBoxStyle.Critical)
+            QuerieDB.Close()
             QuerieDB = Nothing
          Catch
             BDConnect = False
             MsgBox(Err.Number & " - " & Err.Description, MsgBoxStyle.Exclamation)
+            QuerieDB?.Close()
             QuerieDB = Nothing
          Finally
             ShowWaitCursor(False)
+            showMSG = True
          End Try
       Else
          BDConnect = False
