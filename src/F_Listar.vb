@@ -767,7 +767,7 @@ Public Class F_Listar
         Dim x As Integer
         Dim y As Integer
 
-        If LinhaNum = lst_Main.Items.Count - 1 Or LinhaNum < lst_Main.SelectedIndex Then
+        If LinhaNum = lst_Main.Items.Count - 1 Or LinhaNum < lst_Main.SelectedIndex Or LinhaNum < 0 Then
             y = 0
         Else
             y = LinhaNum

@@ -25,6 +25,10 @@ Public Class ListasTests
                  Responder(MsgBoxResult.Yes, MsgBoxResult.Yes)
                  Botao(fListar.ToolBar, 4)
                  Assert.Equal("Abbey Road (1969);Blue Train (1957);", Itens(fListar.lst_Main))
+                 'nothing selected after the delete: typing still finds
+                 fListar.txb_Procura.Text = "bl"
+                 Tocar(fListar.txb_Procura, "OnKeyUp", New KeyEventArgs(Keys.L))
+                 Assert.Equal("Blue Train (1957)", fListar.lst_Main.SelectedItem.ToString)
                  Assert.Equal(0L, Valor("SELECT COUNT(1) FROM Emprestimos WHERE del=0") + Valor("SELECT COUNT(1) FROM GeneroCD WHERE del=0 AND gCd_CD='" & Kind & "'"))
                  Valor("UPDATE CDS SET del=0 WHERE cd_Cod='" & Kind & "'")
                  Tocar(fListar.chk_Todos, "OnClick")
