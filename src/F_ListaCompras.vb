@@ -250,8 +250,9 @@ Public Class F_ListaCompras
             Else
                 cod = CType(Dt_Main.Rows(RegNum).Item(MainTableKeys), System.Guid)
                 SqlCommand.CommandText = "UPDATE ListaCompras SET " & _
-                                "lst_Titulo='" & Replace(txb_Titulo.Text, "'", "´") & "', upd=1 " & _
+                                "lst_Titulo='" & Replace(txb_Titulo.Text, "'", "´") & "', lst_Tipo=@Tipo, upd=1 " & _
                                 "WHERE lst_Cod= '" & cod.ToString & "'"
+                SqlCommand.Parameters.Add(New SqlServerCe.SqlCeParameter("@Tipo", cmb_Tipo.SelectedIndex + 1))
             End If
 
             SqlCommand.ExecuteNonQuery()

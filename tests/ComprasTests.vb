@@ -32,7 +32,10 @@ Public Class ComprasTests
                  Dim c As F_ListaCompras = Detalhe(Of F_ListaCompras)(0)
                  Assert.Equal("Ficção", c.txb_Genero.Text)
                  c.txb_Titulo.Text = "Matrix Reloaded"
+                 c.cmb_Tipo.SelectedIndex = 2
                  Botao(c.ToolBar, 1)
+                 'the entry reloads as saved, with its new type
+                 Assert.Equal(2, c.cmb_Tipo.SelectedIndex)
                  c.Close()
                  Assert.Equal("Matrix Reloaded;Nevermind;Ensaio;", Itens(fListar.lst_Main))
                  'search by type, then by a title nothing has (the form asks; No leaves the list)
