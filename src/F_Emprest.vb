@@ -190,10 +190,9 @@ Public Class F_Emprest
 			chk_Dev.Checked = IsDBNull(Dt_Main.Rows(RegNum).Item("emp_Devolucao"))
 
 			If Dt_Main.Rows(RegNum).Item("emp_NDias") > 0 Then
-				' emp_NDias holds the list index, not a number of days. Picking "30" stores 3 and
-				' loads back as index 3. SavInfo, SavEmp and Pesquisar all use the same index
-				' mapping, so changing the list order changes the meaning of every stored row.
-				cmb_Dias.SelectedIndex = Dt_Main.Rows(RegNum).Item("emp_Ndias")
+				' emp_NDias holds the number of days picked, not its place in the list: picking "30"
+				' stores 30 and loads back as the item "30". 0 is no period.
+				cmb_Dias.SelectedIndex = cmb_Dias.Items.IndexOf(Dt_Main.Rows(RegNum).Item("emp_Ndias").ToString)
 			Else
 				cmb_Dias.SelectedIndex = -1
 			End If
@@ -305,7 +304,7 @@ Public Class F_Emprest
 			If cmb_Dias.SelectedIndex = -1 Then
 				NDias = 0
 			Else
-				NDias = cmb_Dias.SelectedIndex
+				NDias = cmb_Dias.SelectedItem
 			End If
 
 			If chk_Dev.Checked Then
@@ -486,7 +485,7 @@ Public Class F_Emprest
 			If cmb_Dias.SelectedIndex = -1 Then
 				NDias = 0
 			Else
-				NDias = cmb_Dias.SelectedIndex
+				NDias = cmb_Dias.SelectedItem
 			End If
 
 			If chk_Dev.Checked Then
@@ -721,7 +720,7 @@ Public Class F_Emprest
 			SoftStr.Append(" AND ")
 		End If
 		If cmb_Dias.SelectedIndex <> -1 Then
-			SoftStr.Append("Emprestimos.emp_NDias=" & cmb_Dias.SelectedIndex)
+			SoftStr.Append("Emprestimos.emp_NDias=" & cmb_Dias.SelectedItem)
 			SoftStr.Append(" AND ")
 		End If
 		If txb_Obs.Text.Trim <> "" Then

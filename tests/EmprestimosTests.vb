@@ -27,8 +27,11 @@ Public Class EmprestimosTests
                  Dim d As F_Emprest = Detalhe(Of F_Emprest)(1)
                  Assert.Equal("Kind of Blue", d.cmb_Titulo.Text)
                  d.txb_Obs.Text = "capa riscada"
+                 d.cmb_Dias.SelectedIndex = 0
                  Botao(d.ToolBar, 1)
                  Assert.Equal("capa riscada", Valor("SELECT emp_Obs FROM Emprestimos WHERE emp_CodCD='" & Kind & "'"))
+                 'the first period, 5 days, reloads as such (not as no period)
+                 Assert.Equal("5", d.cmb_Dias.Text)
                  'search by title (the titles are those lent)
                  Responder(MsgBoxResult.No)
                  Pesquisar(Of F_Emprest)(Sub(p)
