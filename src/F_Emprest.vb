@@ -596,17 +596,15 @@ Public Class F_Emprest
 			InfoAlt = False
 			RegNovo = False
 
-			' When opened for a preset item, the save is followed by closing the form, so no
-			' reload is needed.
-			If Not Emprestar Then
-				'Fazer SELECT ao registo acabado de alterar e mostrá-lo
-				Adp_Main.SelectCommand.CommandText = "SELECT Emprestimos.* FROM " & MainTable & " WHERE Emprestimos.del=0 AND " & MainTableKeys & " = '" & NewGuid.ToString & "' " & MainTableSort
+			'Fazer SELECT ao registo acabado de alterar e mostrá-lo
+			Adp_Main.SelectCommand.CommandText = "SELECT Emprestimos.* FROM " & MainTable & " WHERE Emprestimos.del=0 AND " & MainTableKeys & " = '" & NewGuid.ToString & "' " & MainTableSort
 
-				'Recarrega a informação contida no form.
-				Dt_Main.Clear()
-				Adp_Main.Fill(Dt_Main)
-				Recarrega = True
-			End If
+			'Recarrega a informação contida no form.
+			Dt_Main.Clear()
+			Adp_Main.Fill(Dt_Main)
+			' The reloaded row gives the closing code the loan's key (CodArtigo). A loan for a preset
+			' item adds no line to the list form (fListar).
+			If Not Emprestar Then Recarrega = True
 
 			' Tells the caller the loan was recorded.
 			TudoOK = True

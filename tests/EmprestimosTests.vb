@@ -11,7 +11,9 @@ Public Class EmprestimosTests
         NaUI(Sub()
                  Cds()
                  fListar.lst_Main.SelectedIndex = 2
+                 Dim l As F_Emprest = Nothing
                  Quando(Of F_Emprest)(Sub(f)
+                                          l = f
                                           f.txb_Nome.Text = "Ana"
                                           f.chk_Dev.Checked = False
                                           f.cmb_Dias.SelectedIndex = 2
@@ -20,6 +22,8 @@ Public Class EmprestimosTests
                  Botao(fListar.ToolBar, 7)
                  Assert.Equal(Today.AddDays(15), Valor("SELECT emp_Devolucao FROM Emprestimos WHERE emp_CodCD='" & Kind & "'"))
                  Assert.Equal(True, Valor("SELECT cd_Emprest FROM CDS WHERE cd_Cod='" & Kind & "'"))
+                 'the closed form tells its caller the new loan's key
+                 Assert.Equal(Valor("SELECT emp_Cod FROM Emprestimos WHERE emp_CodCD='" & Kind & "'").ToString, l.CodArtigo.ToString)
                  Valor("UPDATE CDS SET cd_Emprest=1 WHERE cd_Cod='" & Abbey & "'")
                  Valor("INSERT INTO Emprestimos (emp_Titulo, emp_Nome, emp_Data, emp_Tipo, emp_CodCD) VALUES ('Abbey Road', 'Rui', '12-01-2008', 2, '" & Abbey & "')")
                  Emprestimos()
