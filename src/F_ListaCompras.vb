@@ -813,15 +813,18 @@ Public Class F_ListaCompras
             sqlcmd.CommandText = "SELECT gCmp_Genero FROM GeneroCompra WHERE del=0 AND gCmp_Compra='" & Dt_Main.Rows(RegNum).Item(MainTableKeys).ToString & "'"
 
             Dim ReaderDB As SqlServerCe.SqlCeDataReader
+            ' The genre links are written with their own command while sqlcmd's reader is open.
+            Dim sqlcmdGen As New SqlServerCe.SqlCeCommand("", QuerieDBCE)
 
             ReaderDB = sqlcmd.ExecuteReader()
 
             While ReaderDB.Read
-                sqlcmd.CommandText = "INSERT INTO " & strAux & "(" & strTabAux & "," & strIDAux & ", ins) " & _
+                sqlcmdGen.CommandText = "INSERT INTO " & strAux & "(" & strTabAux & "," & strIDAux & ", ins) " & _
                               "VALUES ('" & codNovo.ToString & _
                               "','" & ReaderDB.Item("gCmp_Genero").ToString & "',1)"
-                sqlcmd.ExecuteNonQuery()
+                sqlcmdGen.ExecuteNonQuery()
             End While
+            ReaderDB.Close()
 
             ' The genre links are only soft deleted after they have been copied to the new item.
             ' After that the list entry itself is soft deleted.
@@ -841,6 +844,7 @@ Public Class F_ListaCompras
             MsgBox(Err.Number & " - " & ErrorToString, MsgBoxStyle.Exclamation)
         Finally
             ShowWaitCursor(False)
+            QuerieDBCE.Close()
         End Try
     End Sub
 #End Region

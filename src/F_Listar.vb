@@ -509,12 +509,14 @@ Public Class F_Listar
                 If M_Principal.QuerieDBCE.State = ConnectionState.Closed Then M_Principal.QuerieDBCE.Open()
                 command.CommandText = "SELECT gCmp_Genero FROM GeneroCompra WHERE del=0 AND gCmp_Compra='" & CType(lst_Main.Items(lst_Main.SelectedIndex), C_CombosGUID).Codigo.ToString & "'"
                 Dim lGen As SqlServerCe.SqlCeDataReader = command.ExecuteReader
+                ' The genre links are written with their own command while this one's reader is open.
                 While lGen.Read
-                    With command
+                    With New SqlServerCe.SqlCeCommand("", M_Principal.QuerieDBCE)
                         .CommandText = "INSERT INTO " & FTab & "(" & FCod & "," & FGen & ", ins) VALUES ('" & guid.ToString & "','" & lGen.Item("gCmp_Genero").ToString & "',1)"
                         .ExecuteNonQuery()
                     End With
                 End While
+                lGen.Close()
 
                 command.CommandText = "UPDATE GeneroCompra SET del=1 WHERE gCmp_Compra='" & CType(lst_Main.Items(lst_Main.SelectedIndex), C_CombosGUID).Codigo.ToString & "'"
                 command.ExecuteNonQuery()

@@ -95,6 +95,8 @@ Public Class F_Listas
             ShowWaitCursor(True)
 
             Dim SCmdCE As SqlCeCommand = New SqlCeCommand("", QuerieDBCE)
+            ' The genre links are written with their own command while SCmdCE's reader is open.
+            Dim SCmdGen As SqlCeCommand = New SqlCeCommand("", QuerieDBCE)
 			Dim SDrCE As SqlCeDataReader
 			Dim CESqlException As SqlCeException
 
@@ -155,9 +157,10 @@ Public Class F_Listas
                 SDrCE = SCmdCE.ExecuteReader()
 
                 While SDrCE.Read()
-                    SCmdCE.CommandText = "INSERT INTO " & IdGeneroMedia & "(" & ClebMedia & "," & ClebGeneroMedia & ", ins) VALUES (" & "'" & CodItem & "','" & SDrCE.Item("gCmp_Genero").ToString & "',1)"
-                    SCmdCE.ExecuteNonQuery()
+                    SCmdGen.CommandText = "INSERT INTO " & IdGeneroMedia & "(" & ClebMedia & "," & ClebGeneroMedia & ", ins) VALUES (" & "'" & CodItem & "','" & SDrCE.Item("gCmp_Genero").ToString & "',1)"
+                    SCmdGen.ExecuteNonQuery()
                 End While
+                SDrCE.Close()
 
                 ' Rows are flagged with del=1 rather than deleted. Every list query filters on
                 ' del=0, so the entry leaves the shopping list.
@@ -178,6 +181,7 @@ Public Class F_Listas
                 MsgBox(CStr(Err.Number) + " - " + ErrorToString(), 48)
             Finally
                 ShowWaitCursor(False)
+                QuerieDBCE.Close()
             End Try
 
         End If
