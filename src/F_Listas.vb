@@ -596,13 +596,14 @@ Public Class F_Listas
             End If
 
             QuerieDBCE.Close()
-            trv_Main.EndUpdate()
 
         Catch SQLClientException As SqlCeException
             MsgBox(SQLClientException.NativeError.ToString + " - " + SQLClientException.Message + ControlChars.Lf + ControlChars.Lf + SQLClientException.Source, 16)
         Catch SQLClientException As Exception
 			MsgBox(SQLClientException.Message, 16)
 		Finally
+			' The tree redraws again after an error too.
+			trv_Main.EndUpdate()
 			ShowWaitCursor(False)
 			QuerieDBCE.Close()
 		End Try
