@@ -685,8 +685,8 @@ Public Class F_Emprest
 
 	''' <summary>
 	''' Returns 0 when matches were found and the form is closing with them, 1 when there were no
-	''' criteria or the user declined, and 2 when the user asked to keep searching with the full
-	''' list restored.
+	''' criteria, the user declined or the count failed, and 2 when the user asked to keep
+	''' searching with the full list restored.
 	''' </summary>
 	Private Function Pesquisar() As Int16
 		Dim SoftStr As StringBuilder = New StringBuilder
@@ -728,6 +728,8 @@ Public Class F_Emprest
 
 		ShowWaitCursor(False)
 		If SoftStr.Length = 0 Then Return 1
+		' A count that fails ends the search as declining it does.
+		Pesquisar = 1
 		'Mostra os registos da pesquisa
 		Try
 			Dim SelectCommand As New SqlCeCommand("", QuerieDBCE)

@@ -430,6 +430,8 @@ Public Class F_ListaCompras
             Return 1
         End If
 
+        ' A count that fails ends the search as declining it does.
+        Pesquisar = 1
         Try
             Dim sqlcmd As New SqlServerCe.SqlCeCommand("", QuerieDBCE)
 
