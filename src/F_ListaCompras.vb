@@ -579,7 +579,11 @@ Public Class F_ListaCompras
                     End While
 
                     txb_Genero.Text = Mid(aux, 1, aux.Length - 2)
+                Else
+                    ' Every linked genre was deleted from the genre table.
+                    txb_Genero.Text = ""
                 End If
+                SQLReader.Close()
             Else
                 txb_Genero.Text = ""
             End If
