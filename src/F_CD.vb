@@ -1,4 +1,5 @@
 Imports System.Data.SqlServerCe
+Imports System.Data.SqlClient
 
 Partial Public Class F_CD
     Inherits System.Windows.Forms.Form
