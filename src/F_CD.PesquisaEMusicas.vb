@@ -129,9 +129,9 @@ Partial Public Class F_CD
                 'Se não existem registos
                 'Devolve 2 e repõe strADP_Main
                 If cmdTemp.ExecuteScalar = 0 Then
-                    ' 292 is YesNo plus Question plus DefaultButton2, so No is preselected. Exit
+                    ' DefaultButton2 preselects No. Exit
                     ' Function still runs Finally, which closes the connection and clears InfoAlt.
-                    If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 292) = MsgBoxResult.No Then
+                    If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
                         Pesquisar = 1
                         Exit Function
                     Else
@@ -154,10 +154,10 @@ Partial Public Class F_CD
                 Exit Function
 
             Catch mySQLExcp As SqlCeException
-                MsgBox(mySQLExcp.NativeError & "-" & mySQLExcp.Message, 16)
+                MsgBox(mySQLExcp.NativeError & "-" & mySQLExcp.Message, MsgBoxStyle.Critical)
                 Pesquisar = 1
             Catch myEx As Exception
-                MsgBox(Err.Number & " - " & myEx.Message, 16)
+                MsgBox(Err.Number & " - " & myEx.Message, MsgBoxStyle.Critical)
                 Pesquisar = 1
             Finally
                 QuerieDBCE.Close()
@@ -200,10 +200,10 @@ Partial Public Class F_CD
             Return True
 
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message, MsgBoxStyle.Critical)
             VerDetalhe = False
         Catch myEx As Exception
-            MsgBox(Err.Number & " - " & myEx.Message, 16)
+            MsgBox(Err.Number & " - " & myEx.Message, MsgBoxStyle.Critical)
             VerDetalhe = False
         Finally
             ShowWaitCursor(False)
@@ -235,7 +235,7 @@ Partial Public Class F_CD
             Return True
 
         Catch myEx As Exception
-            MsgBox(Err.Number & " - " & myEx.Message, 16)
+            MsgBox(Err.Number & " - " & myEx.Message, MsgBoxStyle.Critical)
         Finally
             ShowWaitCursor(False)
         End Try
@@ -290,9 +290,9 @@ Partial Public Class F_CD
             more = False
 
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, MsgBoxStyle.Critical)
         Catch myEx As Exception
-            MsgBox(myEx.Message, 16)
+            MsgBox(myEx.Message, MsgBoxStyle.Critical)
         Finally
             QuerieDBCE.Close()
         End Try
@@ -346,9 +346,9 @@ Partial Public Class F_CD
             Next
 
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, MsgBoxStyle.Critical)
         Catch myEx As Exception
-            MsgBox(myEx.Message, 16)
+            MsgBox(myEx.Message, MsgBoxStyle.Critical)
         Finally
             ShowWaitCursor(False)
             QuerieDBCE.Close()
@@ -427,9 +427,9 @@ Partial Public Class F_CD
             pnl_ListaM.Visible = True
 
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, MsgBoxStyle.Critical)
         Catch myEx As Exception
-            MsgBox(myEx.Message, 16)
+            MsgBox(myEx.Message, MsgBoxStyle.Critical)
         Finally
             ShowWaitCursor(False)
             QuerieDBCE.Close()
@@ -516,11 +516,11 @@ Partial Public Class F_CD
             pnl_FichaM.Visible = False
             pnl_ListaM.Visible = True
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, MsgBoxStyle.Critical)
             SavInfoM = True
             InfoAlt = True
         Catch
-            MsgBox(Err.Number & " - " & ErrorToString(), 48)
+            MsgBox(Err.Number & " - " & ErrorToString(), MsgBoxStyle.Exclamation)
             SavInfoM = True
             InfoAlt = True
         Finally

@@ -370,9 +370,9 @@ Partial Public Class F_CD
 
             If InfoAlt Or RegNovo Then
                 x = MsgBox(LoadResGlobal.GetString(AppIdioma & "_SavRegTest"), MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question)
-                ' 6 and 7 are the Yes and No results of the message box; any other answer is
+                ' Any answer other than Yes or No is
                 ' treated as Cancel.
-                If x = 6 Then
+                If x = MsgBoxResult.Yes Then
                     ' Only tab 0 saves through SavInfo and tab 1 through SavInfoM; with any other
                     ' TabSelected nothing is saved and False is returned.
                     If TabSelected = 0 Then
@@ -381,7 +381,7 @@ Partial Public Class F_CD
                         Cancelou = SavInfoM()
                     End If
                     Disparou = False
-                ElseIf x = 7 Then
+                ElseIf x = MsgBoxResult.No Then
                     InfoAlt = False
                     Cancelou = False
                     RegNovo = False

@@ -385,8 +385,7 @@ Partial Public Class F_DVDs
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             Dim Cods As String = CodigosPesquisa(Cmd)
             If Cods = "" Then
-                ' 292: Sim/Não com Não por omissão
-                If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 292) = MsgBoxResult.No Then Return 1
+                If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then Return 1
                 Return 2
             End If
             ' F_Listar.CarregarInfo só recebe texto: leva os códigos encontrados

@@ -274,7 +274,7 @@ Public Class F_Emprest
 			Beep()
 			ShowWaitCursor(False)
 
-			MsgBox(LoadResGlobal.GetString(AppIdioma & "_Obrig") & " " & Faltam, 64)
+			MsgBox(LoadResGlobal.GetString(AppIdioma & "_Obrig") & " " & Faltam, MsgBoxStyle.Information)
 			Return True
 		End If
 	End Function
@@ -740,8 +740,7 @@ Public Class F_Emprest
 			If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
 
 			If SelectCommand.ExecuteScalar = 0 Then
-				' 292 is YesNo + Question with the second button (No) as default.
-				If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 292) = MsgBoxResult.No Then
+				If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then
 					Return 1
 				Else
 					If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
@@ -803,7 +802,7 @@ Public Class F_Emprest
 			cmb_Dias.Items.Add("")
 			cmb_Dias.Visible = True
 		Catch ex As Exception
-			MsgBox(ex.Message, 16)
+			MsgBox(ex.Message, MsgBoxStyle.Critical)
 		Finally
 			QuerieDBCE.Close()
 		End Try
@@ -962,10 +961,10 @@ Public Class F_Emprest
 	Private Sub bt_Devolver_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim SelectCommand As SqlCeCommand
 		If Dt_Main.Rows.Count = 0 Then
-			MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, 48)
+			MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, MsgBoxStyle.Exclamation)
 			Exit Sub
 		End If
-		If (MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_Devolucao"), Dt_Main.Rows(RegNum).Item("emp_Titulo").ToString, vbNewLine), 292, LoadResLocal.GetString(AppIdioma & "_DevTitulo"))) = MsgBoxResult.No Then Exit Sub
+		If (MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_Devolucao"), Dt_Main.Rows(RegNum).Item("emp_Titulo").ToString, vbNewLine), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2, LoadResLocal.GetString(AppIdioma & "_DevTitulo"))) = MsgBoxResult.No Then Exit Sub
 		ShowWaitCursor(True)
 		Try
 			SelectCommand = New SqlCeCommand("", QuerieDBCE)

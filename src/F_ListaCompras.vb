@@ -443,7 +443,7 @@ Public Class F_ListaCompras
 
             If sqlcmd.ExecuteScalar = 0 Then
                 '-> "Nenhum Artigo encontrado com os parametros Indicados...!")
-                If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 32 + 256 + 4, Nothing) = MsgBoxResult.No Then
+                If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2 + MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.No Then
                     Return 1
                 Else
                     If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
@@ -766,11 +766,11 @@ Public Class F_ListaCompras
             Exit Sub
         End If
 
-        ' 36 is the question icon plus Yes/No. The "_Tipos" key with lst_Tipo appended names the
+        ' The "_Tipos" key with lst_Tipo appended names the
         ' item's type in the message.
         If MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_Adicionar").ToString, _
                                   CStr(Dt_Main.Rows(RegNum).Item("lst_Titulo")), _
-                                  LoadResGlobal.GetString(AppIdioma & "_Tipos" & Dt_Main.Rows(RegNum).Item("lst_Tipo"))), 36, Nothing) <> MsgBoxResult.Yes Then
+                                  LoadResGlobal.GetString(AppIdioma & "_Tipos" & Dt_Main.Rows(RegNum).Item("lst_Tipo"))), MsgBoxStyle.YesNo + MsgBoxStyle.Question, Nothing) <> MsgBoxResult.Yes Then
             Exit Sub
         End If
 

@@ -81,16 +81,14 @@ Public Class F_Listas
         ' A selected node without a parent is a group header, not an item, so it is rejected just
         ' like an empty list.
         If TotalReg = 0 Then
-			MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, 48)
+			MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, MsgBoxStyle.Exclamation)
             Exit Sub
         ElseIf trv_Main.SelectedNode Is Nothing OrElse trv_Main.SelectedNode.Parent Is Nothing Then
-            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SelRegisto"), 48)
+            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SelRegisto"), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
-        ' Style 36 is Question (32) plus YesNo (4). Elsewhere, 48 is Exclamation and 16 is
-        ' Critical.
-        If MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_Adicionar").ToString, trv_Main.SelectedNode.Text, trv_Main.SelectedNode.Parent.Text), 36) = MsgBoxResult.Yes Then
+        If MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_Adicionar").ToString, trv_Main.SelectedNode.Text, trv_Main.SelectedNode.Parent.Text), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
 
             ShowWaitCursor(True)
 
@@ -176,9 +174,9 @@ Public Class F_Listas
                 lbl_TotalReg.Text = TotalReg
 
             Catch CESqlException
-                MsgBox(CESqlException.NativeError.ToString + " - " + CESqlException.Message + ControlChars.Lf + ControlChars.Lf + CESqlException.Source, 16)
+                MsgBox(CESqlException.NativeError.ToString + " - " + CESqlException.Message + ControlChars.Lf + ControlChars.Lf + CESqlException.Source, MsgBoxStyle.Critical)
             Catch
-                MsgBox(CStr(Err.Number) + " - " + ErrorToString(), 48)
+                MsgBox(CStr(Err.Number) + " - " + ErrorToString(), MsgBoxStyle.Exclamation)
             Finally
                 ShowWaitCursor(False)
                 QuerieDBCE.Close()
@@ -202,10 +200,10 @@ Public Class F_Listas
 		Dim CESqlException As SqlCeException
 
         If TotalReg = 0 Then
-            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, 48)
+            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, MsgBoxStyle.Exclamation)
             Exit Sub
         ElseIf trv_Main.SelectedNode Is Nothing OrElse trv_Main.SelectedNode.Parent Is Nothing Then
-            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SelRegisto"), 48)
+            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SelRegisto"), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
@@ -238,7 +236,7 @@ Public Class F_Listas
             ' deleted and the flag is reset to 0. Otherwise the loan form opens. A NULL flag
             ' cannot be converted to Boolean and ends in the general error message.
             If CType(SCmdCE.ExecuteScalar, Boolean) Then
-                If MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_NaoEmprest"), trv_Main.SelectedNode.Text), 36) = MsgBoxResult.Yes Then
+                If MsgBox(SubstituirTexto(LoadResGlobal.GetString(AppIdioma & "_NaoEmprest"), trv_Main.SelectedNode.Text), MsgBoxStyle.YesNo + MsgBoxStyle.Question) = MsgBoxResult.Yes Then
                     ShowWaitCursor(True)
 
                     If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
@@ -288,9 +286,9 @@ Public Class F_Listas
             End If
 
         Catch CESqlException
-            MsgBox(CESqlException.NativeError.ToString + " - " + CESqlException.Message + ControlChars.Lf + ControlChars.Lf + CESqlException.Source, 16)
+            MsgBox(CESqlException.NativeError.ToString + " - " + CESqlException.Message + ControlChars.Lf + ControlChars.Lf + CESqlException.Source, MsgBoxStyle.Critical)
         Catch
-            MsgBox(CStr(Err.Number) + " - " + ErrorToString(), 48)
+            MsgBox(CStr(Err.Number) + " - " + ErrorToString(), MsgBoxStyle.Exclamation)
         Finally
             QuerieDBCE.Close()
             ShowWaitCursor(False)
@@ -304,10 +302,10 @@ Public Class F_Listas
 		Dim CESqlException As SqlCeException
 
 		If TotalReg = 0 Then
-			MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, 48)
+			MsgBox(LoadResGlobal.GetString(AppIdioma & "_SemReg").ToString, MsgBoxStyle.Exclamation)
 			Exit Sub
         ElseIf trv_Main.SelectedNode Is Nothing OrElse trv_Main.SelectedNode.Parent Is Nothing Then
-            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SelRegisto"), 48)
+            MsgBox(LoadResGlobal.GetString(AppIdioma & "_SelRegisto"), MsgBoxStyle.Exclamation)
             Exit Sub
         End If
 
@@ -356,9 +354,9 @@ Public Class F_Listas
 			lbl_TotalReg.Text = TotalReg
 
 		Catch CESqlException
-			MsgBox(CESqlException.Message + ControlChars.Lf + ControlChars.Lf + CESqlException.Source, 16)
+			MsgBox(CESqlException.Message + ControlChars.Lf + ControlChars.Lf + CESqlException.Source, MsgBoxStyle.Critical)
 		Catch
-			MsgBox(Err.Description + ControlChars.Lf + ControlChars.Lf + Err.Source, 16)
+			MsgBox(Err.Description + ControlChars.Lf + ControlChars.Lf + Err.Source, MsgBoxStyle.Critical)
 		Finally
 			QuerieDBCE.Close()
 			ShowWaitCursor(False)
@@ -598,9 +596,9 @@ Public Class F_Listas
             QuerieDBCE.Close()
 
         Catch SQLClientException As SqlCeException
-            MsgBox(SQLClientException.NativeError.ToString + " - " + SQLClientException.Message + ControlChars.Lf + ControlChars.Lf + SQLClientException.Source, 16)
+            MsgBox(SQLClientException.NativeError.ToString + " - " + SQLClientException.Message + ControlChars.Lf + ControlChars.Lf + SQLClientException.Source, MsgBoxStyle.Critical)
         Catch SQLClientException As Exception
-			MsgBox(SQLClientException.Message, 16)
+			MsgBox(SQLClientException.Message, MsgBoxStyle.Critical)
 		Finally
 			' The tree redraws again after an error too.
 			trv_Main.EndUpdate()
@@ -722,9 +720,9 @@ Public Class F_Listas
             lbl_Custo.Text = Math.Round(TotalValores, 2)
 
         Catch SQLException As SqlCeException
-			MsgBox(SQLException.NativeError.ToString + " - " + SQLException.Message + ControlChars.Lf + ControlChars.Lf + SQLException.Source, 16)
+			MsgBox(SQLException.NativeError.ToString + " - " + SQLException.Message + ControlChars.Lf + ControlChars.Lf + SQLException.Source, MsgBoxStyle.Critical)
 		Catch SQLException As Exception
-			MsgBox(SQLException.Message, 16)
+			MsgBox(SQLException.Message, MsgBoxStyle.Critical)
         Finally
             ShowWaitCursor(False)
             QuerieDBCE.Close()

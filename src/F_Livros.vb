@@ -309,8 +309,7 @@ Partial Public Class F_Livros
             Adp_Main.SelectCommand.Parameters.Clear()
             Dim Cods As String = CodigosPesquisa(Cmd)
             If Cods = "" Then
-                ' 292 = YesNo + Question + DefaultButton2
-                If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), 292) = MsgBoxResult.No Then Return 1
+                If MsgBox(LoadResGlobal.GetString(AppIdioma & "_ResultPesq"), MsgBoxStyle.YesNo + MsgBoxStyle.Question + MsgBoxStyle.DefaultButton2) = MsgBoxResult.No Then Return 1
                 Adp_Main.SelectCommand.CommandText = strAdp_Main
                 Return 2
             End If
@@ -320,9 +319,9 @@ Partial Public Class F_Livros
             QuerieDBCE.Close()
             Me.Close()
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & "-" & mySQLExcp.Message, 16)
+            MsgBox(mySQLExcp.NativeError & "-" & mySQLExcp.Message, MsgBoxStyle.Critical)
         Catch myEx As Exception
-            MsgBox(Err.Number & " - " & myEx.Message, 16)
+            MsgBox(Err.Number & " - " & myEx.Message, MsgBoxStyle.Critical)
         Finally
             QuerieDBCE.Close()
             ShowWaitCursor(False)
@@ -361,9 +360,9 @@ Partial Public Class F_Livros
             If cmb_Editora.Items.Count > 0 Then MostraRegistos()
             Return True
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message, MsgBoxStyle.Critical)
         Catch myEx As Exception
-            MsgBox(Err.Number & " - " & myEx.Message, 16)
+            MsgBox(Err.Number & " - " & myEx.Message, MsgBoxStyle.Critical)
         Finally
             ShowWaitCursor(False)
         End Try
@@ -379,7 +378,7 @@ Partial Public Class F_Livros
             bt_Novo_Click(Nothing, Nothing)
             Return True
         Catch myEx As Exception
-            MsgBox(Err.Number & " - " & myEx.Message, 16)
+            MsgBox(Err.Number & " - " & myEx.Message, MsgBoxStyle.Critical)
         Finally
             ShowWaitCursor(False)
         End Try
@@ -413,7 +412,7 @@ Partial Public Class F_Livros
             End While
             dtr.Close()
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, MsgBoxStyle.Critical)
         Finally
             QuerieDBCE.Close()
         End Try
@@ -437,7 +436,7 @@ Partial Public Class F_Livros
                 cmdTemp.ExecuteNonQuery()
             Next
         Catch mySQLExcp As SqlCeException
-            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, 16)
+            MsgBox(mySQLExcp.NativeError & " - " & mySQLExcp.Message & vbLf & vbLf & mySQLExcp.Source, MsgBoxStyle.Critical)
         Finally
             QuerieDBCE.Close()
         End Try
