@@ -387,7 +387,7 @@ Partial Public Class F_CD
 
         Dim Cmd_Musicas As New SqlCeCommand()
         Dim dtrResults As SqlCeDataReader
-        Dim bEOF As Boolean
+        Dim more As Boolean
 
         Cmd_Musicas.Connection = QuerieDBCE
 
@@ -399,9 +399,9 @@ Partial Public Class F_CD
             'Ler info da tabela Musicas
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             dtrResults = Cmd_Musicas.ExecuteReader
-            bEOF = dtrResults.Read
-            If bEOF = True Then
-                While bEOF = True
+            more = dtrResults.Read
+            If more = True Then
+                While more = True
                     ' The column order is code, number, name, artist, time. SavInfoM writes back
                     ' by these sub-item indexes.
                     Dim lsvTemp As New System.Windows.Forms.ListViewItem(dtrResults("mus_Cod").ToString)
@@ -410,7 +410,7 @@ Partial Public Class F_CD
                     lsvTemp.SubItems.Add(dtrResults("mus_Artista").ToString)
                     lsvTemp.SubItems.Add(dtrResults("mus_Tempo").ToString)
                     lsv_Musicas.Items.Add(lsvTemp)
-                    bEOF = dtrResults.Read
+                    more = dtrResults.Read
                 End While
                 RegNumM = 0
             End If
@@ -469,14 +469,14 @@ Partial Public Class F_CD
             Musicas_Cmd.Parameters.Clear()
 
             'Actualiza lsv
-            Dim scaninfoitem As ListViewItem
+            Dim lsvItem As ListViewItem
             If RegNovo = True Then
-                scaninfoitem = New ListViewItem(varGuid.ToString)
-                scaninfoitem.SubItems.Add(txb_NumeroM.Text)
-                scaninfoitem.SubItems.Add(txb_Musica.Text)
-                scaninfoitem.SubItems.Add(txb_ArtistaM.Text)
-                scaninfoitem.SubItems.Add(txb_Tempo.Text)
-                lsv_Musicas.Items.Add(scaninfoitem)
+                lsvItem = New ListViewItem(varGuid.ToString)
+                lsvItem.SubItems.Add(txb_NumeroM.Text)
+                lsvItem.SubItems.Add(txb_Musica.Text)
+                lsvItem.SubItems.Add(txb_ArtistaM.Text)
+                lsvItem.SubItems.Add(txb_Tempo.Text)
+                lsv_Musicas.Items.Add(lsvItem)
                 ' The count already includes the new track, and the stored value is only ever
                 ' raised. With cd_NMusicas at 10, adding the 11th track stores 11.
                 If lsv_Musicas.Items.Count > Dt_Main.Rows(RegNum).Item("cd_NMusicas") Then

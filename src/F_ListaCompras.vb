@@ -386,7 +386,7 @@ Public Class F_ListaCompras
     Private Function Pesquisar() As Short
         ' Each condition ends in " AND ", and the last 4 characters ("AND ") are cut before use.
         ' For example, "ListaCompras.lst_Tipo =2 AND " becomes "ListaCompras.lst_Tipo =2 ".
-        Dim stab As String
+        Dim Str_Generos As String
         Dim sSQL As New System.Text.StringBuilder()
 
         'Título
@@ -405,7 +405,7 @@ Public Class F_ListaCompras
             sSQL.Append(" AND ")
         End If
 
-        stab = ""
+        Str_Generos = ""
         Dim I As Short = 0
 
         'Se foram alterados Géneros e algum foi Seleccionado.
@@ -413,12 +413,12 @@ Public Class F_ListaCompras
             sSQL.Append("ListaCompras." & MainTableKeys & " IN (SELECT gCmp_Compra FROM GeneroCompra WHERE del=0 AND gCmp_Genero IN (")
 
             While I <= aGenero.GetUpperBound(0)
-                stab &= "'" & aGenero(I) & "',"
+                Str_Generos &= "'" & aGenero(I) & "',"
                 I += 1
             End While
             ' This drops the trailing comma. For example, two codes give "'a','b'".
-            stab = Mid(stab, 1, stab.Length - 1)
-            sSQL.Append(stab)
+            Str_Generos = Mid(Str_Generos, 1, Str_Generos.Length - 1)
+            sSQL.Append(Str_Generos)
             sSQL.Append(")) AND ")
         End If
 

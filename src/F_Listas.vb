@@ -72,11 +72,11 @@ Public Class F_Listas
     Private Sub bt_Adicionar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Dim CodItem As String
 		Dim IdMedia As String
-		Dim ClebMedia As String
+		Dim CampoMedia As String
 		Dim NomeMedia As String
-        Dim TabelaGenero As String
-        Dim IdGeneroMedia As String
-        Dim ClebGeneroMedia As String
+        Dim TabMedia As String
+        Dim TabGeneroMedia As String
+        Dim CampoGenero As String
 
         ' A selected node without a parent is a group header, not an item, so it is rejected just
         ' like an empty list.
@@ -113,33 +113,33 @@ Public Class F_Listas
                 ' case, so any other index would leave the table names unset.
                 Select Case trv_Main.SelectedNode.Parent.Index
                     Case 0
-                        TabelaGenero = "DVDS"
+                        TabMedia = "DVDS"
                         IdMedia = "dvd_Cod"
                         NomeMedia = "dvd_titulo"
 
-                        IdGeneroMedia = "GeneroDVD"
-                        ClebMedia = "gDvd_DVD"
-                        ClebGeneroMedia = "gDvd_Genero"
+                        TabGeneroMedia = "GeneroDVD"
+                        CampoMedia = "gDvd_DVD"
+                        CampoGenero = "gDvd_Genero"
                     Case 1
-                        TabelaGenero = "CDS"
+                        TabMedia = "CDS"
                         IdMedia = "cd_Cod"
                         NomeMedia = "cd_titulo"
 
-                        IdGeneroMedia = "GeneroCD"
-                        ClebMedia = "gCd_CD"
-                        ClebGeneroMedia = "gCd_Genero"
+                        TabGeneroMedia = "GeneroCD"
+                        CampoMedia = "gCd_CD"
+                        CampoGenero = "gCd_Genero"
                     Case 2
-                        TabelaGenero = "Livros"
+                        TabMedia = "Livros"
                         IdMedia = "liv_Cod"
                         NomeMedia = "liv_titulo"
 
-                        IdGeneroMedia = "GeneroLiv"
-                        ClebMedia = "gLiv_Livro"
-                        ClebGeneroMedia = "gLiv_Genero"
+                        TabGeneroMedia = "GeneroLiv"
+                        CampoMedia = "gLiv_Livro"
+                        CampoGenero = "gLiv_Genero"
                 End Select
 
                 ' The title goes in as a parameter, while the GUID code is embedded as text.
-                SCmdCE.CommandText = "INSERT INTO " & TabelaGenero & " (" & IdMedia & ", " & NomeMedia & ", ins) VALUES (" & "'" & CodItem & "', @Titulo, 1)"
+                SCmdCE.CommandText = "INSERT INTO " & TabMedia & " (" & IdMedia & ", " & NomeMedia & ", ins) VALUES (" & "'" & CodItem & "', @Titulo, 1)"
                 SCmdCE.Parameters.Add(New SqlCeParameter("@Titulo", trv_Main.SelectedNode.Text))
                 SCmdCE.ExecuteNonQuery()
                 ' The same command is reused for the statements below, so the title parameter is
@@ -155,7 +155,7 @@ Public Class F_Listas
                 SDrCE = SCmdCE.ExecuteReader()
 
                 While SDrCE.Read()
-                    SCmdGen.CommandText = "INSERT INTO " & IdGeneroMedia & "(" & ClebMedia & "," & ClebGeneroMedia & ", ins) VALUES (" & "'" & CodItem & "','" & SDrCE.Item("gCmp_Genero").ToString & "',1)"
+                    SCmdGen.CommandText = "INSERT INTO " & TabGeneroMedia & "(" & CampoMedia & "," & CampoGenero & ", ins) VALUES (" & "'" & CodItem & "','" & SDrCE.Item("gCmp_Genero").ToString & "',1)"
                     SCmdGen.ExecuteNonQuery()
                 End While
                 SDrCE.Close()
@@ -192,9 +192,9 @@ Public Class F_Listas
 	''' </summary>
 	Private Sub bt_Emprestimo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Dim IdMedia As String
-		Dim TabelaCompra As String
-		Dim ClebEmprest As String
-		Dim QtdRcbEmprest As String
+		Dim TabMedia As String
+		Dim CampoCodEmprest As String
+		Dim CampoEmprest As String
 		Dim CodMedia As String
 		Dim SCmdCE As SqlCeCommand
 		Dim CESqlException As SqlCeException
@@ -210,23 +210,23 @@ Public Class F_Listas
         Select Case cmb_Tipos.SelectedIndex
 
             Case 0
-                TabelaCompra = "DVDS"
+                TabMedia = "DVDS"
                 IdMedia = "dvd_Cod"
-                ClebEmprest = "emp_CodDVD"
-                QtdRcbEmprest = "dvd_Emprest"
+                CampoCodEmprest = "emp_CodDVD"
+                CampoEmprest = "dvd_Emprest"
             Case 1
-                TabelaCompra = "CDS"
+                TabMedia = "CDS"
                 IdMedia = "cd_Cod"
-                ClebEmprest = "emp_CodCD"
-                QtdRcbEmprest = "cd_Emprest"
+                CampoCodEmprest = "emp_CodCD"
+                CampoEmprest = "cd_Emprest"
             Case 2
-                TabelaCompra = "Livros"
+                TabMedia = "Livros"
                 IdMedia = "liv_Cod"
-                ClebEmprest = "emp_CodLivro"
-                QtdRcbEmprest = "liv_Emprest"
+                CampoCodEmprest = "emp_CodLivro"
+                CampoEmprest = "liv_Emprest"
         End Select
 
-        SCmdCE = New SqlCeCommand("SELECT " & QtdRcbEmprest & " FROM " & TabelaCompra & " WHERE " & IdMedia & "='" & trv_Main.SelectedNode.Tag & "'", QuerieDBCE)
+        SCmdCE = New SqlCeCommand("SELECT " & CampoEmprest & " FROM " & TabMedia & " WHERE " & IdMedia & "='" & trv_Main.SelectedNode.Tag & "'", QuerieDBCE)
 
         Try
 
@@ -241,10 +241,10 @@ Public Class F_Listas
 
                     If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
 
-                    SCmdCE.CommandText = "UPDATE Emprestimos SET del=1 WHERE " & ClebEmprest & "='" & trv_Main.SelectedNode.Tag & "'"
+                    SCmdCE.CommandText = "UPDATE Emprestimos SET del=1 WHERE " & CampoCodEmprest & "='" & trv_Main.SelectedNode.Tag & "'"
                     SCmdCE.ExecuteNonQuery()
 
-                    SCmdCE.CommandText = "UPDATE " & TabelaCompra & " SET " & QtdRcbEmprest & "=0 WHERE " & IdMedia & "='" & trv_Main.SelectedNode.Tag & "'"
+                    SCmdCE.CommandText = "UPDATE " & TabMedia & " SET " & CampoEmprest & "=0 WHERE " & IdMedia & "='" & trv_Main.SelectedNode.Tag & "'"
                     SCmdCE.ExecuteNonQuery()
 
                     ShowWaitCursor(False)

@@ -151,7 +151,7 @@ SairTry:
             Dim sFicheiro As String
             Dim dr As SqlCeDataReader
             Dim f As System.IO.FileStream
-            Dim read As System.IO.BinaryWriter
+            Dim bw As System.IO.BinaryWriter
             Try
                 If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
                 ' A Publicidade row is live when today lies between pub_Inicio and pub_Fim, both
@@ -170,11 +170,11 @@ SairTry:
                         ' pub_FileName so that Bitmap can load them from a path; the Finally
                         ' removes that file again.
                         f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                        read = New System.IO.BinaryWriter(f)
+                        bw = New System.IO.BinaryWriter(f)
                         sRetorno = dr("pub_Imagem")
-                        read.Write(sRetorno)
-                        read.Flush()
-                        read.Close()
+                        bw.Write(sRetorno)
+                        bw.Flush()
+                        bw.Close()
                         f.Close()
                         pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                         pic_Fundo.Invalidate()
@@ -190,7 +190,7 @@ SairTry:
                         ' row is scheduled.
                         LoadImagem(pic_Fundo, "inicial.jpg", True, "")
                     Finally
-                        If read IsNot Nothing Then read.Close()
+                        If bw IsNot Nothing Then bw.Close()
                         If f IsNot Nothing Then f.Close()
                         If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                     End Try
@@ -347,7 +347,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 5 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -358,17 +358,17 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
@@ -405,7 +405,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 5 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -416,17 +416,17 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
@@ -461,7 +461,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 5 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -472,17 +472,17 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
@@ -517,7 +517,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 5 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -528,17 +528,17 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
@@ -574,7 +574,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 5 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -585,17 +585,17 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
@@ -631,7 +631,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 5 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -642,17 +642,17 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
                 Catch
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try
@@ -723,7 +723,7 @@ SairTry:
         Dim sFicheiro As String
         Dim dr As SqlCeDataReader
         Dim f As System.IO.FileStream
-        Dim read As System.IO.BinaryWriter
+        Dim bw As System.IO.BinaryWriter
         Try
             If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
             cmd.CommandText = "SELECT COUNT(1) FROM Publicidade WHERE pub_local = 1 AND pub_Inicio <= '" & Format(Today, "MM-dd-yyyy") & "' AND pub_Fim >= '" & Format(Today, "MM-dd-yyyy") & "'"
@@ -734,11 +734,11 @@ SairTry:
                 Try
                     sFicheiro = GetAppPath() & (dr("pub_FileName")).ToString()
                     f = New System.IO.FileStream(sFicheiro, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
-                    read = New System.IO.BinaryWriter(f)
+                    bw = New System.IO.BinaryWriter(f)
                     sRetorno = dr("pub_Imagem")
-                    read.Write(sRetorno)
-                    read.Flush()
-                    read.Close()
+                    bw.Write(sRetorno)
+                    bw.Flush()
+                    bw.Close()
                     f.Close()
                     pic_Fundo.Image = New System.Drawing.Bitmap(sFicheiro)
                     pic_Fundo.Invalidate()
@@ -749,7 +749,7 @@ SairTry:
                     MsgBox(CStr(Err.Number) & " - " & oEx.Message, MsgBoxStyle.Critical)
                     LoadImagem(pic_Fundo, "Final.gif", True, "")
                 Finally
-                    If read IsNot Nothing Then read.Close()
+                    If bw IsNot Nothing Then bw.Close()
                     If f IsNot Nothing Then f.Close()
                     If System.IO.File.Exists(sFicheiro) Then System.IO.File.Delete(sFicheiro)
                 End Try

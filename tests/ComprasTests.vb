@@ -60,8 +60,8 @@ Public Class ComprasTests
         Valor("INSERT INTO GeneroCompra (gCmp_Compra, gCmp_Genero) VALUES ('" & Cod & "', '" & Jazz & "')")
         Valor("INSERT INTO GeneroCompra (gCmp_Compra, gCmp_Genero, del) VALUES ('" & Cod & "', '" & Rock & "', 1)")
     End Sub
-    Private Shared Sub Passou(ByVal Tabela As String, ByVal Titulo As String, ByVal Ligacao As String)
-        Assert.Equal(1L, Valor("SELECT COUNT(1) FROM " & Tabela & " INNER JOIN " & Ligacao & " WHERE " & Titulo))
+    Private Shared Sub Passou(ByVal Tabela As String, ByVal Condicao As String, ByVal Ligacao As String)
+        Assert.Equal(1L, Valor("SELECT COUNT(1) FROM " & Tabela & " INNER JOIN " & Ligacao & " WHERE " & Condicao))
         Assert.Equal(0L, Valor("SELECT COUNT(1) FROM ListaCompras WHERE del=0") + Valor("SELECT COUNT(1) FROM GeneroCompra WHERE del=0"))
     End Sub
 
