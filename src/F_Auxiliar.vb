@@ -279,11 +279,10 @@ Public Class F_Auxiliar
     Private Sub bt_UnselAll_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles bt_UnSelAll.MouseDown
         'tira todos
         Dim i As Integer = 0
-        Dim j As Integer = 0
         ' The upper bound is read once, before the loop starts, and each pass moves item 0. With 3
         ' items it runs 3 times and empties the list. Indexing by i would skip items as the list
         ' shrinks.
-        For i = j To lst_Select.Items.Count - 1
+        For i = 0 To lst_Select.Items.Count - 1
             lst_Dispon.Items.Add(lst_Select.Items(0))
             lst_Select.Items.Remove(lst_Select.Items(0))
         Next
@@ -293,10 +292,9 @@ Public Class F_Auxiliar
     Private Sub bt_SelAll_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles bt_SelAll.MouseDown
         'Selecciona todos
         Dim i As Integer = 0
-        Dim j As Integer = 0
         ' Same pattern as the unselect-all loop: the count is fixed at the start and item 0 is
         ' always moved.
-        For i = j To lst_Dispon.Items.Count - 1
+        For i = 0 To lst_Dispon.Items.Count - 1
             lst_Select.Items.Add(lst_Dispon.Items(0))
             lst_Dispon.Items.Remove(lst_Dispon.Items(0))
         Next

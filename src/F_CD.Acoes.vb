@@ -217,7 +217,7 @@ Partial Public Class F_CD
             Catch ex As SqlCeException
                 MsgBox(ex.NativeError.ToString & " - " & ex.Message, MsgBoxStyle.Critical)
             Catch ex As Exception
-                MsgBox(ex.Message.ToString, MsgBoxStyle.Critical)
+                MsgBox(ex.Message, MsgBoxStyle.Critical)
             End Try
         End If
     End Sub

@@ -689,45 +689,45 @@ Public Class F_Emprest
 	''' searching with the full list restored.
 	''' </summary>
 	Private Function Pesquisar() As Int16
-		Dim SoftStr As StringBuilder = New StringBuilder
+		Dim strSQL As StringBuilder = New StringBuilder
 
 		'Quais os critérios de pesquisa ???
 		If cmb_Titulo.Text.Trim <> "" Then
-			SoftStr.Append("Emprestimos.emp_titulo = '" & Replace(DirectCast(cmb_Titulo.SelectedItem, C_CombosGUID).Descricao, "'", "''") & "'")
-			SoftStr.Append(" AND ")
+			strSQL.Append("Emprestimos.emp_titulo = '" & Replace(DirectCast(cmb_Titulo.SelectedItem, C_CombosGUID).Descricao, "'", "''") & "'")
+			strSQL.Append(" AND ")
 		End If
 		If cmb_Tipo.Text.Trim <> "" Then
-			SoftStr.Append("Emprestimos.emp_tipo = " & cmb_Tipo.SelectedIndex + 1)
-			SoftStr.Append(" AND ")
+			strSQL.Append("Emprestimos.emp_tipo = " & cmb_Tipo.SelectedIndex + 1)
+			strSQL.Append(" AND ")
 		End If
 		If Not chk_Dev.Checked Then
-			SoftStr.Append(MainTable)
-			SoftStr.Append(".emp_Devolucao ='" & Format(dtp_Dev.Value, "MM-dd-yyyy"))
-			SoftStr.Append("' AND ")
+			strSQL.Append(MainTable)
+			strSQL.Append(".emp_Devolucao ='" & Format(dtp_Dev.Value, "MM-dd-yyyy"))
+			strSQL.Append("' AND ")
 		End If
 		If Not chk_Data.Checked Then
-			SoftStr.Append(MainTable)
-			SoftStr.Append(".emp_Data ='" & Format(dtp_Data.Value, "MM-dd-yyyy") & "'")
-			SoftStr.Append(" AND ")
+			strSQL.Append(MainTable)
+			strSQL.Append(".emp_Data ='" & Format(dtp_Data.Value, "MM-dd-yyyy") & "'")
+			strSQL.Append(" AND ")
 		End If
 		If txb_Nome.Text <> "" Then
 			' Names and notes are always saved with ' replaced by ´. The search applies the same
 			' replacement, so typed apostrophes still match stored rows. Titles are escaped by
 			' doubling instead, so they keep their apostrophe.
-			SoftStr.Append("Emprestimos.emp_Nome ='" & Replace(txb_Nome.Text, "'", "´") & "'")
-			SoftStr.Append(" AND ")
+			strSQL.Append("Emprestimos.emp_Nome ='" & Replace(txb_Nome.Text, "'", "´") & "'")
+			strSQL.Append(" AND ")
 		End If
 		If cmb_Dias.SelectedIndex <> -1 Then
-			SoftStr.Append("Emprestimos.emp_NDias=" & cmb_Dias.SelectedItem)
-			SoftStr.Append(" AND ")
+			strSQL.Append("Emprestimos.emp_NDias=" & cmb_Dias.SelectedItem)
+			strSQL.Append(" AND ")
 		End If
 		If txb_Obs.Text.Trim <> "" Then
-			SoftStr.Append("Emprestimos.emp_Obs Like '%" & Replace(txb_Obs.Text, "'", "´") & "%'")
-			SoftStr.Append(" AND ")
+			strSQL.Append("Emprestimos.emp_Obs Like '%" & Replace(txb_Obs.Text, "'", "´") & "%'")
+			strSQL.Append(" AND ")
 		End If
 
 		ShowWaitCursor(False)
-		If SoftStr.Length = 0 Then Return 1
+		If strSQL.Length = 0 Then Return 1
 		' A count that fails ends the search as declining it does.
 		Pesquisar = 1
 		'Mostra os registos da pesquisa
@@ -736,7 +736,7 @@ Public Class F_Emprest
 
 			' Mid drops the last 4 characters, "AND ", of the trailing " AND ". The space that is
 			' left separates the filter from ORDER BY.
-			SelectCommand.CommandText = "SELECT COUNT(1) FROM Emprestimos WHERE Emprestimos.del=0 AND " & Mid(SoftStr.ToString, 1, SoftStr.Length - 4)
+			SelectCommand.CommandText = "SELECT COUNT(1) FROM Emprestimos WHERE Emprestimos.del=0 AND " & Mid(strSQL.ToString, 1, strSQL.Length - 4)
 			If QuerieDBCE.State = ConnectionState.Closed Then QuerieDBCE.Open()
 
 			If SelectCommand.ExecuteScalar = 0 Then
@@ -752,7 +752,7 @@ Public Class F_Emprest
 				'Cria uma string com as opções de pesquisa
 
 				Adp_Main.SelectCommand.CommandText = "SELECT Emprestimos.* FROM Emprestimos WHERE Emprestimos.del=0 AND " & _
-				Mid(SoftStr.ToString, 1, SoftStr.Length - 4) & _
+				Mid(strSQL.ToString, 1, strSQL.Length - 4) & _
 				MainTableSort
 				RegNum = 0
 
@@ -877,7 +877,7 @@ Public Class F_Emprest
 
 				Emprestar = CDbl(Tipo) > -1
 
-				If guidArtigo.ToString.Trim <> "" Then
+				If guidArtigo.Trim <> "" Then
 					FindComboItemGUID(Me.cmb_Titulo, String2Guid(guidArtigo))
 					cmb_Titulo.Enabled = False
 				End If
@@ -1169,12 +1169,10 @@ Public Class F_Emprest
 #End Region
 
 	Private Sub ToolBar_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar.ButtonClick
-		Dim ButtonPressed As ToolBarButton
-		ButtonPressed = e.Button
 		' The index is the order in which ConfigToolbar adds the buttons, not a button identity.
 		' Inserting, removing or reordering a button there shifts every case below, including the
 		' separator at 5 and help at 7.
-		Select Case Me.ToolBar.Buttons.IndexOf(ButtonPressed)
+		Select Case Me.ToolBar.Buttons.IndexOf(e.Button)
 			Case 0
 				bt_Pesquisar_Click(Nothing, Nothing)
 			Case 1

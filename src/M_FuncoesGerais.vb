@@ -377,8 +377,7 @@ Module M_FuncoesGerais
 
                 ' Instantiate and return the new Guid, releasing the
                 ' cryptography context.
-                Dim tmpGuid As New Guid(bytes)
-                guid = tmpGuid
+                guid = New Guid(bytes)
             Finally
                 'Free the cryptography context.
                 If Not provider.Equals(IntPtr.Zero) Then

@@ -46,7 +46,7 @@ Namespace Global.OpenNETCF.WinAPI.Registry
         'Numbers and booleans are stored as DWORD, the rest as text
         Public Function SetKeyValue(ByVal subKey As String, ByVal value As Object, ByVal valueName As String) As Integer
             Dim k As RegistryKey = Raiz.CreateSubKey(Caminho & "\" & subKey)
-            If TypeOf value Is Boolean Then value = CInt(Math.Abs(CInt(value)))
+            If TypeOf value Is Boolean Then value = Math.Abs(CInt(value))
             If TypeOf value Is Integer Then k.SetValue(valueName, value, RegistryValueKind.DWord) Else k.SetValue(valueName, CStr(value))
             k.Close()
             Return 0
