@@ -155,6 +155,7 @@ Partial Public Class F_CD
             ShowWaitCursor(True)
             Me.Tabs.SelectedIndex = 0
             Me.TabMusicas.Visible = False
+            Me.MusicasOcultas = True
             Me.LimpaForm()
             Me.InfoAlt = False
             Me.RegNovo = False
@@ -487,6 +488,13 @@ Partial Public Class F_CD
 #Region " Ações Interface "
 
     ''' <summary>
+    ''' The tracks tab is refused while it is hidden (search mode, a new CD), as its header stays.
+    ''' </summary>
+    Private Sub Tabs_Selecting(ByVal sender As Object, ByVal e As TabControlCancelEventArgs) Handles Tabs.Selecting
+        e.Cancel = MusicasOcultas AndAlso e.TabPage Is TabMusicas
+    End Sub
+
+    ''' <summary>
     ''' While unsaved changes are pending (SavRegTest returns True), the tab's content is not
     ''' loaded.
     ''' </summary>
@@ -517,7 +525,7 @@ Partial Public Class F_CD
             End Try
         ElseIf Tabs.SelectedIndex = 2 Then
             TabSelected = 2
-            If RegNovo Then
+            If RegNovo Or EmPesq Then
                 LoadImagem(pic_Foto, "ImagemVazia.jpg", True, "")
             Else
                 ' The photo blob is written to a file named by cd_FileName in the application

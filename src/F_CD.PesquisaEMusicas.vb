@@ -187,6 +187,7 @@ Partial Public Class F_CD
             bt_OK.Visible = False
             bt_Inserir.Visible = True
             TabMusicas.Visible = True
+            MusicasOcultas = False
             pnl_Tabs.Enabled = True
             pnl_Inserir.Visible = False
 
@@ -229,6 +230,7 @@ Partial Public Class F_CD
             pnl_Tabs.Enabled = True
             pnl_Inserir.Visible = False
             TabMusicas.Visible = False
+            MusicasOcultas = True
 
             ModoNovo = True
             Call bt_Novo_Click(Nothing, Nothing)

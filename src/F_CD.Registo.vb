@@ -192,6 +192,7 @@ Partial Public Class F_CD
             MostraReg = False
             chk_Emprestado.Enabled = False
             If TabMusicas.Visible = False Then TabMusicas.Visible = True
+            MusicasOcultas = False
 
         Catch ex As Exception
             MsgBox(Err.Number & " - " & ex.Message, MsgBoxStyle.Critical)

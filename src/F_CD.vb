@@ -169,6 +169,8 @@ Partial Public Class F_CD
 
     Dim TabSelected As Short
     Dim EmPesq As Boolean
+    'Separador Músicas escondido (o Visible de um TabPage não esconde o separador)
+    Dim MusicasOcultas As Boolean
     Dim ModoDet As Boolean = False
     Dim ModoNovo As Boolean = False
     Dim EntraNovo As Boolean = False

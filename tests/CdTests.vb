@@ -82,6 +82,15 @@ Public Class CdTests
     Public Sub PesquisaPorTituloAnoEGeneroEAvisaQuandoNadaEncontra()
         NaUI(Sub()
                  Lista()
+                 'search mode on the form's first use: Imagem shows the empty picture, Músicas is out of reach
+                 Botao(fListar.ToolBar, 0)
+                 Responder()
+                 fCDs.Tabs.SelectedIndex = 2
+                 fCDs.Tabs.SelectedIndex = 1
+                 Assert.Equal(2, fCDs.Tabs.SelectedIndex)
+                 Assert.NotNull(fCDs.pic_Foto.Image)
+                 Assert.Empty(Mensagens)
+                 Botao(fCDs.ToolBar, 4)
                  NovoCd("Kind of Blue", "1959", "Modal").Close()
                  NovoCd("Jazz at Massey Hall", "1953", "Jazz").Close()
                  Dim Procurar = Function(Criterios As Action(Of F_CD)) As String
