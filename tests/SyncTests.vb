@@ -141,6 +141,20 @@ Public Class SyncTests
              End Sub)
     End Sub
 
+    'Clicks F_Sync's Cancelar at the first message the program handles once F_Sync is open: a
+    'timer of Mono's ticks too seldom to fall within a job's DoEvents
+    Private Class CancelarSync
+        Implements IMessageFilter
+        Private Feito As Boolean
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            If Feito OrElse Aberto(Of F_Sync)() Is Nothing Then Return False
+            Feito = True
+            Aberto(Of F_Sync)().bt_Cancelar.PerformClick()
+            Return False
+        End Function
+    End Class
+
     'Cancel, answered Yes, during Enviar, Limpar PPC or Limpar PC: no error box, the form stays
     'open and neither side changes
     <Fact>
@@ -148,20 +162,15 @@ Public Class SyncTests
         For Each Accao As Func(Of F_Sincronizacao, Control) In New Func(Of F_Sincronizacao, Control)() {Function(f) f.pic_Enviar, Function(f) f.pic_ApagarPPC, Function(f) f.pic_ApagarPC}
             NaUI(Sub()
                      Preparar()
-                     Dim Relogio As New Windows.Forms.Timer With {.Interval = 1}
-                     AddHandler Relogio.Tick, Sub()
-                                                  If Aberto(Of F_Sync)() Is Nothing Then Exit Sub
-                                                  Relogio.Stop()
-                                                  Aberto(Of F_Sync)().bt_Cancelar.PerformClick()
-                                              End Sub
-                     Relogio.Start()
+                     Dim Filtro As New CancelarSync
+                     Application.AddMessageFilter(Filtro)
                      Dim Fechado As Boolean = True
                      Responder(MsgBoxResult.Yes, MsgBoxResult.Yes, MsgBoxResult.Yes)
                      Sincronizar(Sub(f)
                                      Tocar(Accao(f))
                                      Fechado = f.IsDisposed
                                  End Sub)
-                     Relogio.Dispose()
+                     Application.RemoveMessageFilter(Filtro)
                      Assert.False(Fechado)
                      Assert.Equal(3, Mensagens.Count)
                      Assert.Equal(0L, PC("SELECT COUNT(1) FROM DVDS"))
