@@ -70,6 +70,7 @@ Partial Public Class F_CD
             ' All mode flags are reset so that the next Show starts clean.
             ModoDet = False
             ModoNovo = False
+            EmPesq = False
             Recarrega = False
             RegNovo = False
             InfoAlt = False

@@ -100,6 +100,7 @@ Partial Public Class F_Livros
         End If
         ModoDet = False
         ModoNovo = False
+        EmPesq = False
         Recarrega = False
         RegNovo = False
         InfoAlt = False

@@ -197,4 +197,28 @@ Public Class CdTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub DepoisDeUmaPesquisaFechadaODetalheMarcaEGravaAAlteracaoEMostraAFoto()
+        NaUI(Sub()
+                 Cds()
+                 Dim Png As New IO.MemoryStream
+                 Using Foto As New Drawing.Bitmap(7, 5)
+                     Foto.Save(Png, Drawing.Imaging.ImageFormat.Png)
+                 End Using
+                 Valor("UPDATE CDS SET cd_FileName = 'foto.png', cd_Foto = X'" & BitConverter.ToString(Png.ToArray).Replace("-", "") & "' WHERE cd_Cod = '" & Kind & "'")
+                 'search mode left by the close box, not by OK or Cancelar
+                 Botao(fListar.ToolBar, 0)
+                 fCDs.Close()
+                 Dim f As F_CD = Detalhe(Of F_CD)(fListar.lst_Main.FindString("Kind of Blue"))
+                 f.Tabs.SelectedIndex = 2
+                 Assert.Equal(7, f.pic_Foto.Image.Width)
+                 f.Tabs.SelectedIndex = 0
+                 Teclar(f.txb_Titulo, "!")
+                 Assert.True(f.bt_Gravar.Visible)
+                 Responder(MsgBoxResult.Yes)
+                 f.Close()
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM CDS WHERE cd_Titulo = 'Kind of Blue!' AND upd = 1"))
+             End Sub)
+    End Sub
+
 End Class

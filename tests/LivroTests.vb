@@ -97,4 +97,23 @@ Public Class LivroTests
              End Sub)
     End Sub
 
+    <Fact>
+    Public Sub DepoisDeUmaPesquisaFechadaODetalheMarcaEGravaAAlteracao()
+        NaUI(Sub()
+                 BaseDadosNova()
+                 Valor("INSERT INTO Livros (liv_Titulo) VALUES ('Ensaio')")
+                 Principal.mnu_Livros.PerformClick()
+                 'search mode left by the close box, not by OK
+                 Botao(fListar.ToolBar, 0)
+                 fLivros.Close()
+                 Dim f As F_Livros = Detalhe(Of F_Livros)(0)
+                 Tocar(f.txb_Titulo, "OnKeyPress", New KeyPressEventArgs("s"c))
+                 f.txb_Titulo.Text = "Ensaios"
+                 Assert.True(f.bt_Gravar.Visible)
+                 Responder(MsgBoxResult.Yes)
+                 f.Close()
+                 Assert.Equal(1L, Valor("SELECT COUNT(1) FROM Livros WHERE liv_Titulo = 'Ensaios' AND upd = 1"))
+             End Sub)
+    End Sub
+
 End Class
